@@ -74,7 +74,7 @@ namespace Assignment4
 
 
             //Add a random png asteroid as an image based on the folder of assets by enumerated character
-            this.image = Image.FromFile(String.Format(@"images\{0}.png", random.Next(6)));
+            this.image = Image.FromFile(String.Format(@"images/{0}.png", random.Next(6)));
 
         }
 

@@ -38,7 +38,7 @@ namespace Assignment4
             // For example, a width of 1920 gives 9.6, which rounds to 10 px per key press. Key
             // repeat turns a held key into steady motion.
             this.velocity = Convert.ToInt32(gamePlayArea.Width * 0.005);
-            image = Image.FromFile(String.Format(@"images\{0}.png", "ship"));
+            image = Image.FromFile(String.Format(@"images/{0}.png", "ship"));
 
         }
 
