@@ -91,7 +91,7 @@ Public Class EmailManagement
             mailMsg.Body = m_body
             mailMsg.Priority = MailPriority.Normal
 
-            client = New SmtpClient("smtp.gmail.com")
+            client = New SmtpClient(System.Configuration.ConfigurationManager.AppSettings("SmtpHost"))
             client.UseDefaultCredentials = False
             client.Credentials = New System.Net.NetworkCredential("quizmailer@mail.example", "<SMTP_PASSWORD>")
             client.EnableSsl = True
