@@ -20,7 +20,8 @@ Public Class Login
         Dim found As Boolean = command.ExecuteReader().HasRows
         db.myConnection.Close()
         If found Then
-            System.Web.Security.FormsAuthentication.RedirectFromLoginPage(txtUserName.Text, False)
+            System.Web.Security.FormsAuthentication.SetAuthCookie(txtUserName.Text, False)
+            Response.Redirect(If(Request.QueryString("ReturnUrl"), System.Web.Security.FormsAuthentication.DefaultUrl))
         Else
             lblMessage.Text = "Wrong user name or password"
         End If

@@ -6,9 +6,7 @@
             <asp:BoundField DataField="CommentContent" HeaderText="Comment" />
             <asp:BoundField DataField="QuizName" HeaderText="Quiz" />
             <asp:BoundField DataField="CommentDate" HeaderText="Date" />
-            <asp:HyperLinkField Text="Edit" DataNavigateUrlFields="CommentId" DataNavigateUrlFormatString="EditComments.aspx?EditCommentId={0}" />
-            <asp:HyperLinkField Text="Approve" DataNavigateUrlFields="CommentId" DataNavigateUrlFormatString="EditComments.aspx?ApproveCommentId={0}" />
-            <asp:HyperLinkField Text="Delete" DataNavigateUrlFields="CommentId" DataNavigateUrlFormatString="EditComments.aspx?DeleteCommentId={0}" />
+            <asp:TemplateField><ItemTemplate><a href='EditComments.aspx?EditCommentId=<%# Eval("CommentId") %>'>Edit</a> <a href='EditComments.aspx?ApproveCommentId=<%# Eval("CommentId") %>'>Approve</a> <a href='EditComments.aspx?DeleteCommentId=<%# Eval("CommentId") %>'>Delete</a></ItemTemplate></asp:TemplateField>
         </Columns>
     </asp:GridView>
     <asp:SqlDataSource ID="SqlDataSourceSelectNotVisibleComments" runat="server" ConnectionString="<%$ ConnectionStrings:learningConnectionString %>" ProviderName="<%$ ConnectionStrings:learningConnectionString.ProviderName %>"

@@ -9,8 +9,7 @@
             <asp:BoundField DataField="QuizDescription" HeaderText="Description" />
             <asp:TemplateField HeaderText="Date"><ItemTemplate><%# getDate((DateTime)Eval("QuizDate")) %></ItemTemplate></asp:TemplateField>
             <asp:TemplateField HeaderText="Picture"><ItemTemplate><img src='<%# getPicture((string)Eval("QuizPicture")) %>' width="80" alt="" /></ItemTemplate></asp:TemplateField>
-            <asp:HyperLinkField Text="Edit" DataNavigateUrlFields="QuizId" DataNavigateUrlFormatString="EditQuiz.aspx?QuizId={0}" />
-            <asp:HyperLinkField Text="Questions" DataNavigateUrlFields="QuizId" DataNavigateUrlFormatString="EditQuizQuestion.aspx?QuizId={0}" />
+            <asp:TemplateField><ItemTemplate><a href='EditQuiz.aspx?QuizId=<%# Eval("QuizId") %>'>Edit</a> <a href='EditQuizQuestion.aspx?QuizId=<%# Eval("QuizId") %>'>Questions</a></ItemTemplate></asp:TemplateField>
         </Columns>
     </asp:GridView>
     <asp:SqlDataSource ID="SqlDataSourceGetQuizes" runat="server" ConnectionString="<%$ ConnectionStrings:learningConnectionString %>" ProviderName="<%$ ConnectionStrings:learningConnectionString.ProviderName %>"

@@ -4,7 +4,7 @@
     <asp:GridView ID="GridView1" runat="server" DataSourceID="SqlDataSourceQuizQuestions" AutoGenerateColumns="false">
         <Columns>
             <asp:TemplateField HeaderText="Number"><ItemTemplate><%# getIndex() %></ItemTemplate></asp:TemplateField>
-            <asp:HyperLinkField DataTextField="Quiz_QuestionContent" HeaderText="Question" DataNavigateUrlFields="QuizId,Quiz_QuestionId" DataNavigateUrlFormatString="EditQuizQuestion.aspx?QuizId={0}&amp;QuizQuestionId={1}" />
+            <asp:TemplateField HeaderText="Question"><ItemTemplate><a href='EditQuizQuestion.aspx?QuizId=<%# Eval("QuizId") %>&amp;QuizQuestionId=<%# Eval("Quiz_QuestionId") %>'><%# Eval("Quiz_QuestionContent") %></a></ItemTemplate></asp:TemplateField>
             <asp:TemplateField HeaderText="Picture"><ItemTemplate><img src='<%# getPicture((string)Eval("Quiz_QuestionPictureUrl")) %>' width="80" alt="" /></ItemTemplate></asp:TemplateField>
         </Columns>
     </asp:GridView>

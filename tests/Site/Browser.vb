@@ -25,42 +25,41 @@ Public Class Browser
     End Function
 
     ''' <summary>Clicks a button of the page, with pairs of control IDs and values.</summary>
-    Public Function Click(ByVal button As String, ParamArray fields() As String) As String
-        Return Post(fields.Concat({button, "x"}).ToArray(), Nothing)
+    Public Function Click(ByVal button As String, ParamArray named() As String) As String
+        Return Send(client.PostAsync(Action(), New FormUrlEncodedContent(Fields(named.Concat({button, "x"}).ToArray(), {}))).Result)
     End Function
 
     ''' <summary>Raises a postback event, as a grid's Select link does.</summary>
-    Public Function PostBack(ByVal control As String, ByVal argument As String, ParamArray fields() As String) As String
-        Return Post(fields, {"__EVENTTARGET", Prefix & control, "__EVENTARGUMENT", argument})
+    Public Function PostBack(ByVal control As String, ByVal argument As String, ParamArray named() As String) As String
+        Return Send(client.PostAsync(Action(), New FormUrlEncodedContent(Fields(named, {"__EVENTTARGET", Prefix & control, "__EVENTARGUMENT", argument}))).Result)
     End Function
 
-    ''' <summary>Clicks a button with a file in an upload control.</summary>
-    Public Function Upload(ByVal button As String, ByVal fileControl As String, ByVal fileName As String, ParamArray fields() As String) As String
+    ''' <summary>Clicks a button with a file (a few bytes) in an upload control.</summary>
+    Public Function Upload(ByVal button As String, ByVal fileControl As String, ByVal fileName As String, ParamArray named() As String) As String
         Dim form As New MultipartFormDataContent
-        For Each pair In HiddenFields().Concat(Named(fields.Concat({button, "x"}).ToArray()))
+        For Each pair In Fields(named.Concat({button, "x"}).ToArray(), {})
             form.Add(New StringContent(pair.Value), pair.Key)
         Next
         form.Add(New ByteArrayContent({137, 80, 78, 71}), Prefix & fileControl, fileName)
-        Return Send(client.PostAsync(Url, form).Result)
+        Return Send(client.PostAsync(Action(), form).Result)
     End Function
 
-    Private Function Post(ByVal fields() As String, ByVal raw() As String) As String
-        Dim values = HiddenFields().Concat(Named(fields)).ToList()
-        If raw IsNot Nothing Then
-            values.RemoveAll(Function(pair) pair.Key = raw(0) OrElse pair.Key = raw(2))
-            values.Add(New KeyValuePair(Of String, String)(raw(0), raw(1)))
-            values.Add(New KeyValuePair(Of String, String)(raw(2), raw(3)))
-        End If
-        Return Send(client.PostAsync(Url, New FormUrlEncodedContent(values)).Result)
+    ''' <summary>The page's hidden fields, replaced by the given controls' values and the raw fields.</summary>
+    Private Function Fields(ByVal named() As String, ByVal raw() As String) As List(Of KeyValuePair(Of String, String))
+        Dim given = Enumerable.Range(0, named.Length \ 2).Select(Function(i) New KeyValuePair(Of String, String)(Prefix & named(2 * i), named(2 * i + 1))).
+            Concat(Enumerable.Range(0, raw.Length \ 2).Select(Function(i) New KeyValuePair(Of String, String)(raw(2 * i), raw(2 * i + 1)))).ToList()
+        Dim hidden = Regex.Matches(Page, "<input type=""hidden""[^>]*>").Cast(Of Match)().
+            Select(Function(m) New KeyValuePair(Of String, String)(Attribute(m.Value, "name"), Attribute(m.Value, "value")))
+        Return hidden.Where(Function(pair) Not given.Any(Function(g) g.Key = pair.Key)).Concat(given).ToList()
     End Function
 
-    Private Function Named(ByVal fields() As String) As IEnumerable(Of KeyValuePair(Of String, String))
-        Return Enumerable.Range(0, fields.Length \ 2).Select(Function(i) New KeyValuePair(Of String, String)(Prefix & fields(2 * i), fields(2 * i + 1)))
+    Private Shared Function Attribute(ByVal tag As String, ByVal name As String) As String
+        Return Net.WebUtility.HtmlDecode(Regex.Match(tag, "\b" & name & "=""([^""]*)""").Groups(1).Value)
     End Function
 
-    Private Function HiddenFields() As IEnumerable(Of KeyValuePair(Of String, String))
-        Return Regex.Matches(Page, "<input type=""hidden"" name=""([^""]+)"" id=""[^""]*"" value=""([^""]*)""").Cast(Of Match)().
-            Select(Function(m) New KeyValuePair(Of String, String)(m.Groups(1).Value, Net.WebUtility.HtmlDecode(m.Groups(2).Value)))
+    ''' <summary>Where the page's form posts to.</summary>
+    Private Function Action() As Uri
+        Return New Uri(Url, Attribute(Regex.Match(Page, "<form [^>]*>").Value, "action"))
     End Function
 
     Private Function Send(ByVal response As HttpResponseMessage) As String
