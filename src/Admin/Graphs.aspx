@@ -1,6 +1,7 @@
 <%@ Page Title="Graphs" Language="C#" MasterPageFile="~/Site1.Master" AutoEventWireup="false" Inherits="Assignment4.Graphs" %>
 <asp:Content ContentPlaceHolderID="head" runat="server">
     <script>var labelType = 'Native', useGradients = false;</script>
+    <style>.query-color { display: inline-block; width: 12px; margin-right: 4px; }</style>
     <script src="/Scripts/jit.js"></script>
 </asp:Content>
 <asp:Content ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
