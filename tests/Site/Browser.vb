@@ -48,7 +48,10 @@ Public Class Browser
     Private Function Fields(ByVal named() As String, ByVal raw() As String) As List(Of KeyValuePair(Of String, String))
         Dim given = Enumerable.Range(0, named.Length \ 2).Select(Function(i) New KeyValuePair(Of String, String)(Prefix & named(2 * i), named(2 * i + 1))).
             Concat(Enumerable.Range(0, raw.Length \ 2).Select(Function(i) New KeyValuePair(Of String, String)(raw(2 * i), raw(2 * i + 1)))).ToList()
-        Dim hidden = Regex.Matches(Page, "<input type=""hidden""[^>]*>").Cast(Of Match)().
+        ' As a browser does, only the first form's own fields: Mono's Server.Transfer at times goes on to
+        ' render the first page's form after the new one.
+        Dim form = Regex.Match(Page, "<form .*?</form>", RegexOptions.Singleline).Value
+        Dim hidden = Regex.Matches(form, "<input type=""hidden""[^>]*>").Cast(Of Match)().
             Select(Function(m) New KeyValuePair(Of String, String)(Attribute(m.Value, "name"), Attribute(m.Value, "value")))
         Return hidden.Where(Function(pair) Not given.Any(Function(g) g.Key = pair.Key)).Concat(given).ToList()
     End Function
