@@ -71,18 +71,10 @@ Public Class OleDbCommand
         End Using
     End Function
 
+    ' The rows are read through the data adapter into memory, so the reader locks nothing.
     Public Function ExecuteReader() As OleDbDataReader
         Dim table As New DataTable
-        Using command = ToSqlite(), reader = command.ExecuteReader()
-            For i As Integer = 0 To reader.FieldCount - 1
-                table.Columns.Add(If(table.Columns.Contains(reader.GetName(i)), Nothing, reader.GetName(i)), GetType(Object))
-            Next
-            Dim values(reader.FieldCount - 1) As Object
-            While reader.Read()
-                reader.GetValues(values)
-                table.Rows.Add(values)
-            End While
-        End Using
+        Call New OleDbDataAdapter(Me).Fill(table)
         Return New OleDbDataReader(table)
     End Function
 End Class
