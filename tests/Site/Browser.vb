@@ -74,4 +74,8 @@ Public Class Browser
     Public Shared Function Scalar(ByVal sql As String) As Object
         Return Database.Scalar(DatabaseFile, sql)
     End Function
+
+    Public Shared Function Count(ByVal sql As String) As Long
+        Return CLng(Scalar(sql))
+    End Function
 End Class

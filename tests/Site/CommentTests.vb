@@ -48,7 +48,7 @@ Public Class CommentTests
     Public Sub DeletingRemovesTheCommentAndAnEmptyListSaysSo()
         Dim id = AddComment("Spam")
         Assert.DoesNotContain("Spam", admin.Open("Admin/EditComments.aspx?DeleteCommentId=" & id))
-        Assert.Equal(0, CLng(Browser.Scalar("SELECT COUNT(*) FROM Comments WHERE CommentId = " & id)))
+        Assert.Equal(0, Browser.Count("SELECT COUNT(*) FROM Comments WHERE CommentId = " & id))
         Assert.Contains("There are no comments", admin.Open("Admin/EditComments.aspx"))
     End Sub
 End Class

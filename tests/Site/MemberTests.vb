@@ -2,10 +2,6 @@ Imports Xunit
 
 ''' <summary>S13 to S19: the members' pages, the feeds and the web service.</summary>
 Public Class MemberTests
-    Private Shared Function Count(ByVal sql As String) As Long
-        Return CLng(Browser.Scalar(sql))
-    End Function
-
     <Fact>
     Public Sub TheProfileIsSavedWithAndWithoutAvatarAndShownAgain()
         Dim learner = Browser.SignedIn("learner")
@@ -40,28 +36,28 @@ Public Class MemberTests
         learner.Open("RequestPromotion.aspx")
         Assert.Contains("Select Promotion", learner.Click("btnPromote", "drpPromotion", "-1"))
         Assert.Contains("Your request as a teacher has been sent", learner.Click("btnPromote", "drpPromotion", "1"))
-        Assert.Equal(1, Count("SELECT COUNT(*) FROM PromotionsRequest WHERE UserId = 3 AND PromotionTypeId = 1"))
+        Assert.Equal(1, Browser.Count("SELECT COUNT(*) FROM PromotionsRequest WHERE UserId = 3 AND PromotionTypeId = 1"))
         Dim teacher = Browser.SignedIn("teacher")
         teacher.Open("RequestPromotion.aspx")
         Assert.Contains("You are already a teacher", teacher.Click("btnPromote", "drpPromotion", "1"))
         Assert.Contains("Your request as an admin has been sent", teacher.Click("btnPromote", "drpPromotion", "2"))
-        Assert.Equal(0, Count("SELECT COUNT(*) FROM PromotionsRequest WHERE UserId = 2 AND PromotionTypeId = 1"))
+        Assert.Equal(0, Browser.Count("SELECT COUNT(*) FROM PromotionsRequest WHERE UserId = 2 AND PromotionTypeId = 1"))
     End Sub
 
     <Fact>
     Public Sub ATagIsSubscribedOnce()
         Dim learner = Browser.SignedIn("learner")
         learner.Open("SubscribeTags.aspx")
-        Dim firstTag = Count("SELECT TagId FROM Tags WHERE Visible = 1 ORDER BY TagName LIMIT 1")
+        Dim firstTag = Browser.Count("SELECT TagId FROM Tags WHERE Visible = 1 ORDER BY TagName LIMIT 1")
         Assert.Contains("You have been subscribed", learner.PostBack("grvTagSubscribe", "Select$0"))
         Assert.Contains("You have already subscribed to this tag", learner.PostBack("grvTagSubscribe", "Select$0"))
-        Assert.Equal(1, Count("SELECT COUNT(*) FROM TagSubscribers WHERE UserId = 3 AND TagId = " & firstTag))
+        Assert.Equal(1, Browser.Count("SELECT COUNT(*) FROM TagSubscribers WHERE UserId = 3 AND TagId = " & firstTag))
     End Sub
 
     <Fact>
     Public Sub FeedsListTheNewestFirstWithWorkingLinks()
         Browser.Scalar("INSERT INTO Quizes (UserId, QuizName, QuizDescription, QuizDate, QuizPicture) VALUES (1, 'Older & wiser', 'a', '2026-03-01 00:00:00', 'Pictures/Quiz/o.jpg'), (2, 'Newest', 'b', '2026-03-02 00:00:00', 'Pictures/Quiz/n.png')")
-        Dim newest = Count("SELECT MAX(QuizId) FROM Quizes")
+        Dim newest = Browser.Count("SELECT MAX(QuizId) FROM Quizes")
         Dim learner = Browser.SignedIn("learner")
         learner.Open("rssList.aspx")
         Assert.Contains("Select Teacher First", learner.Click("btnTeacher", "drpUsers", "-1"))
@@ -80,7 +76,7 @@ Public Class MemberTests
         Assert.Contains("teacherId=2", learner.Url.Query)
         items = XDocument.Parse(learner.Page).Descendants("item").ToList()
         Assert.Equal("Newest", items(0).Element("title").Value)
-        Assert.Equal(Count("SELECT COUNT(*) FROM Quizes WHERE UserId = 2"), items.Count)
+        Assert.Equal(Browser.Count("SELECT COUNT(*) FROM Quizes WHERE UserId = 2"), items.Count)
         Assert.All(items, Sub(item) Assert.Equal("Tom Teacher", item.Element("author").Value))
 
         learner.Open("rssList.aspx")
@@ -90,11 +86,11 @@ Public Class MemberTests
 
     <Fact>
     Public Sub TheWebServiceReturnsTheQuizzesNewestFirst()
-        Dim newest = Count("SELECT MAX(QuizId) FROM Quizes")
+        Dim newest = Browser.Count("SELECT MAX(QuizId) FROM Quizes")
         Dim table = XDocument.Parse(Browser.SignedIn("learner").Open("WebServiceInteractive.asmx/getLatestQuizzes"))
         Dim ids = table.Descendants("QuizId").Select(Function(id) CLng(id.Value)).ToList()
         Assert.Equal(newest, ids.First())
         Assert.Equal(ids.OrderByDescending(Function(id) id), ids)
-        Assert.Equal(Count("SELECT COUNT(*) FROM Quizes"), ids.Count)
+        Assert.Equal(Browser.Count("SELECT COUNT(*) FROM Quizes"), ids.Count)
     End Sub
 End Class

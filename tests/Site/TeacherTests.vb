@@ -4,15 +4,11 @@ Imports Xunit
 Public Class TeacherTests
     Private ReadOnly teacher As Browser = Browser.SignedIn("teacher")
 
-    Private Shared Function Count(ByVal sql As String) As Long
-        Return CLng(Browser.Scalar(sql))
-    End Function
-
     ''' <summary>Creates a quiz through AddQuiz and returns its id; the browser is left on AddQuizQuestions.</summary>
     Private Function CreateQuiz(ByVal name As String, ByVal tags As String) As Long
         teacher.Open("Teachers/AddQuiz.aspx")
         teacher.Upload("btnCreate", "fileUploadPicture", "cover.png", "txtName", name, "txtDescription", "About " & name, "hdnSelectedTags", tags)
-        Return Count("SELECT MAX(QuizId) FROM Quizes WHERE QuizName = '" & name & "'")
+        Return Browser.Count("SELECT MAX(QuizId) FROM Quizes WHERE QuizName = '" & name & "'")
     End Function
 
     Private Function AddQuestion(ByVal question As String) As String
@@ -22,16 +18,16 @@ Public Class TeacherTests
 
     <Fact>
     Public Sub AddQuizStoresTheQuizWithItsTagsPagesAndPoints()
-        Dim points = Count("SELECT COUNT(*) FROM Users_RankingPoints WHERE UserId = 2")
+        Dim points = Browser.Count("SELECT COUNT(*) FROM Users_RankingPoints WHERE UserId = 2")
         Dim quizId = CreateQuiz("Volcanoes", "Science,Lava")
         Assert.Contains("Number of Questions Left: 6", teacher.Page)
         Assert.Equal("Pictures/Quiz/", CStr(Browser.Scalar("SELECT QuizPicture FROM Quizes WHERE QuizId = " & quizId)).Substring(0, 14))
-        Assert.Equal(2, Count("SELECT COUNT(*) FROM Quiz_Tags INNER JOIN Tags ON Quiz_Tags.TagId = Tags.TagId WHERE QuizId = " & quizId & " AND TagName IN ('Science', 'Lava')"))
-        Assert.Equal(1, Count("SELECT COUNT(*) FROM Tags WHERE TagName = 'Lava'"))
-        Assert.Equal(2, Count("SELECT COUNT(*) FROM PagesNames WHERE PageNameContent IN ('QuizOverview.aspx?quizId=" & quizId & "', 'PlayQuiz.aspx?quizId=" & quizId & "')"))
+        Assert.Equal(2, Browser.Count("SELECT COUNT(*) FROM Quiz_Tags INNER JOIN Tags ON Quiz_Tags.TagId = Tags.TagId WHERE QuizId = " & quizId & " AND TagName IN ('Science', 'Lava')"))
+        Assert.Equal(1, Browser.Count("SELECT COUNT(*) FROM Tags WHERE TagName = 'Lava'"))
+        Assert.Equal(2, Browser.Count("SELECT COUNT(*) FROM PagesNames WHERE PageNameContent IN ('QuizOverview.aspx?quizId=" & quizId & "', 'PlayQuiz.aspx?quizId=" & quizId & "')"))
         ' Only the new tag earns the "Add Tag" points.
-        Assert.Equal(points + 1, Count("SELECT COUNT(*) FROM Users_RankingPoints WHERE UserId = 2"))
-        Assert.Equal(Count("SELECT RankingPointValue FROM RankingPoints WHERE RankingPointType = 'Add Tag'"), Count("SELECT Users_RankingPointValue FROM Users_RankingPoints ORDER BY Users_RankingPointId DESC LIMIT 1"))
+        Assert.Equal(points + 1, Browser.Count("SELECT COUNT(*) FROM Users_RankingPoints WHERE UserId = 2"))
+        Assert.Equal(Browser.Count("SELECT RankingPointValue FROM RankingPoints WHERE RankingPointType = 'Add Tag'"), Browser.Count("SELECT Users_RankingPointValue FROM Users_RankingPoints ORDER BY Users_RankingPointId DESC LIMIT 1"))
     End Sub
 
     <Fact>
@@ -40,13 +36,13 @@ Public Class TeacherTests
         Assert.Contains("One or more tags are required to create a Quiz", teacher.Upload("btnCreate", "fileUploadPicture", "a.png", "txtName", "X", "txtDescription", "Y"))
         Assert.Contains("Image is required to create a Quiz", teacher.Click("btnCreate", "txtName", "X", "txtDescription", "Y", "hdnSelectedTags", "Maths"))
         Assert.Contains("Only jpeg or png files are allowed", teacher.Upload("btnCreate", "fileUploadPicture", "a.gif", "txtName", "X", "txtDescription", "Y", "hdnSelectedTags", "Maths"))
-        Assert.Equal(0, Count("SELECT COUNT(*) FROM Quizes WHERE QuizName = 'X'"))
+        Assert.Equal(0, Browser.Count("SELECT COUNT(*) FROM Quizes WHERE QuizName = 'X'"))
     End Sub
 
     <Fact>
     Public Sub SixQuestionsWithPicturesCompleteTheQuiz()
         Dim quizId = CreateQuiz("Oceans", "Science")
-        Dim points = Count("SELECT COUNT(*) FROM Users_RankingPoints WHERE UserId = 2")
+        Dim points = Browser.Count("SELECT COUNT(*) FROM Users_RankingPoints WHERE UserId = 2")
         Assert.Contains("Only jpeg or png files are allowed", teacher.Upload("btnAddQuestion", "fuPictureUrl", "q.bmp", "txtQuestion", "Q"))
         Assert.Contains("Image is needed to submit a question", teacher.Click("btnAddQuestion", "txtQuestion", "Q"))
         For i = 1 To 5
@@ -54,8 +50,8 @@ Public Class TeacherTests
         Next
         Assert.Contains("Number of Questions Left: 1", teacher.Page)
         Assert.Contains("submitted with its six questions", AddQuestion("Question 6"))
-        Assert.Equal(6, Count("SELECT COUNT(*) FROM Quiz_Questions WHERE QuizId = " & quizId & " AND Quiz_QuestionCorrectAnswer = '3' AND Quiz_QuestionPictureUrl LIKE 'Pictures/Quiz/%.jpg'"))
-        Assert.Equal(points + 6, Count("SELECT COUNT(*) FROM Users_RankingPoints WHERE UserId = 2"))
+        Assert.Equal(6, Browser.Count("SELECT COUNT(*) FROM Quiz_Questions WHERE QuizId = " & quizId & " AND Quiz_QuestionCorrectAnswer = '3' AND Quiz_QuestionPictureUrl LIKE 'Pictures/Quiz/%.jpg'"))
+        Assert.Equal(points + 6, Browser.Count("SELECT COUNT(*) FROM Users_RankingPoints WHERE UserId = 2"))
 
         teacher.Open("Teachers/AddQuizQuestions.aspx")
         Assert.Equal("/Teachers/AddQuiz.aspx", teacher.Url.AbsolutePath)
@@ -77,12 +73,12 @@ Public Class TeacherTests
         Assert.Equal("Dunes", Browser.Scalar("SELECT QuizName FROM Quizes WHERE QuizId = " & quizId))
         Assert.Equal(picture, Browser.Scalar("SELECT QuizPicture FROM Quizes WHERE QuizId = " & quizId))
         Assert.Contains("<li>Sandstorms</li>", teacher.Page)
-        Assert.Equal(2, Count("SELECT COUNT(*) FROM Quiz_Tags INNER JOIN Tags ON Quiz_Tags.TagId = Tags.TagId WHERE QuizId = " & quizId & " AND TagName IN ('History', 'Sandstorms')"))
-        Assert.Equal(2, Count("SELECT COUNT(*) FROM Quiz_Tags WHERE QuizId = " & quizId))
+        Assert.Equal(2, Browser.Count("SELECT COUNT(*) FROM Quiz_Tags INNER JOIN Tags ON Quiz_Tags.TagId = Tags.TagId WHERE QuizId = " & quizId & " AND TagName IN ('History', 'Sandstorms')"))
+        Assert.Equal(2, Browser.Count("SELECT COUNT(*) FROM Quiz_Tags WHERE QuizId = " & quizId))
 
         Assert.Contains("Update done", teacher.Upload("btnUpdate", "fuImage", "new.jpg", "txtName", "Dunes", "txtDescription", "Sand", "hdnSelectedTags", "History"))
         Assert.NotEqual(picture, Browser.Scalar("SELECT QuizPicture FROM Quizes WHERE QuizId = " & quizId))
-        Assert.Equal(1, Count("SELECT COUNT(*) FROM Quiz_Tags WHERE QuizId = " & quizId))
+        Assert.Equal(1, Browser.Count("SELECT COUNT(*) FROM Quiz_Tags WHERE QuizId = " & quizId))
     End Sub
 
     <Fact>
@@ -90,7 +86,7 @@ Public Class TeacherTests
         Dim quizId = CreateQuiz("Forests", "Science")
         AddQuestion("Oak?")
         AddQuestion("Pine?")
-        Dim secondId = Count("SELECT MAX(Quiz_QuestionId) FROM Quiz_Questions WHERE QuizId = " & quizId)
+        Dim secondId = Browser.Count("SELECT MAX(Quiz_QuestionId) FROM Quiz_Questions WHERE QuizId = " & quizId)
         teacher.Open("Teachers/EditQuizQuestion.aspx?QuizId=" & quizId)
         Assert.Contains("Question 2", teacher.Page)
         Assert.Contains("QuizQuestionId=" & secondId, teacher.Page)
@@ -107,6 +103,6 @@ Public Class TeacherTests
 
         Assert.Contains("Add Question 3", teacher.Click("btnAddAnotherQuestion"))
         AddQuestion("Birch?")
-        Assert.Equal(3, Count("SELECT COUNT(*) FROM Quiz_Questions WHERE QuizId = " & quizId))
+        Assert.Equal(3, Browser.Count("SELECT COUNT(*) FROM Quiz_Questions WHERE QuizId = " & quizId))
     End Sub
 End Class
