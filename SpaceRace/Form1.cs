@@ -60,8 +60,10 @@ namespace Assignment4
         private void Form1_Load(object sender, EventArgs e)
         {
             // Maximize first, because the stars below are spread using the DisplayRectangle read
-            // after this.
+            // after this. The screen's working area is taken at once, as a maximised form may be
+            // resized only later.
             this.WindowState = FormWindowState.Maximized;
+            this.Bounds = Screen.FromControl(this).WorkingArea;
 
             for(int i = 0; i < STARS_QUANTITY; i++)
             {

@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using System.Drawing;
 using System.Reflection;
 using System.Windows.Forms;
@@ -76,6 +77,9 @@ public class GameTests : IDisposable
     {
         Assert.Equal(FormWindowState.Maximized, form.WindowState);
         Assert.Equal(500, Count("stars"));
+        // Spread over the maximised window, not over the designer's 284x261.
+        Assert.Contains(Field<System.Collections.IEnumerable>("stars").Cast<object>(),
+            star => ((Rectangle)star.GetType().GetProperty("displayArea").GetValue(star)).Y > 300);
         for (int i = 0; i < 300; i++)
             Call("movementTimer_Tick", form, EventArgs.Empty);
         Assert.Equal(500, Count("stars"));
