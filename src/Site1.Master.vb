@@ -63,5 +63,13 @@ Public Partial Class Site1
 
     End Sub
 
+    ''' <summary>
+    ''' Renders the pages without indenting their markup: Mono writes a multi-line text box's text after
+    ''' a new line and the indent, and a browser drops the new line but posts the indent back as text.
+    ''' </summary>
+    Protected Overrides Sub Render(ByVal writer As System.Web.UI.HtmlTextWriter)
+        MyBase.Render(New System.Web.UI.HtmlTextWriter(writer.InnerWriter, String.Empty))
+    End Sub
+
 End Class
 End Namespace

@@ -105,7 +105,7 @@ Public Class TagsManagement
     Public Function SelectTagIdByTagName(ByVal tagName As String) As Integer
         Try
             myConnection.Open()
-            Dim myCommand As New OleDbCommand("Select Top 1 TagId From Tags Where TagName=@f1", myConnection)
+            Dim myCommand As New OleDbCommand("Select Top 1 TagId From Tags Where TagName=@f1 And Visible=True", myConnection)
             myCommand.Parameters.AddWithValue("@f1", tagName)
             Dim myReader As OleDbDataReader = myCommand.ExecuteReader
             myReader.Read()

@@ -1,7 +1,7 @@
 <%@ Page Title="Promotions" Language="C#" MasterPageFile="~/Site1.Master" AutoEventWireup="false" Inherits="Assignment4.ApprovePromotion" %>
 <asp:Content ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
     <h2>Promotion Requests</h2>
-    <asp:GridView ID="grvPromotions" runat="server" DataSourceID="SqlDataSourcePromotions" DataKeyNames="PromotionRequestId" AutoGenerateSelectButton="true" />
+    <asp:GridView ID="grvPromotions" runat="server" DataSourceID="SqlDataSourcePromotions" DataKeyNames="PromotionRequestId" AutoGenerateSelectButton="true" SelectedRowStyle-BackColor="LightBlue" />
     <asp:Button ID="btnApprove" runat="server" Text="Approve" />
     <asp:Button ID="btnDeny" runat="server" Text="Deny" />
     <asp:Label ID="lblMessage" runat="server" />

@@ -6,6 +6,11 @@
     known.value.split(',').forEach(function (name) {
         if (name) { var option = document.createElement('option'); option.value = name; list.appendChild(option); }
     });
+    // EditQuiz lists the quiz's own tags: an untouched box keeps them.
+    var quizTags = document.getElementById('quizTags');
+    if (!selected.value && quizTags) {
+        selected.value = Array.prototype.map.call(quizTags.getElementsByTagName('li'), function (item) { return item.textContent; }).join(',');
+    }
     input.value = selected.value;
     input.onchange = function () {
         selected.value = input.value.split(',').map(function (name) { return name.trim(); }).filter(function (name) { return name; }).join(',');

@@ -20,7 +20,7 @@
     <p>Description <asp:TextBox ID="txtDescription" runat="server" TextMode="MultiLine" />
         <asp:RequiredFieldValidator ID="RequiredFieldValidator2" runat="server" ControlToValidate="txtDescription" ErrorMessage="Description is required" Text="*" /></p>
     <p>Picture <asp:FileUpload ID="fuImage" runat="server" /></p>
-    <ul><asp:Literal ID="ltrTags" runat="server" /></ul>
+    <ul id="quizTags"><asp:Literal ID="ltrTags" runat="server" /></ul>
     <p>Tags <input id="tagInput" list="knownTags" placeholder="names, separated by commas" /><datalist id="knownTags"></datalist></p>
     <asp:ValidationSummary ID="ValidationSummary1" runat="server" />
     <asp:Button ID="btnUpdate" runat="server" Text="Update" OnClick="btnUpdate_Quiz" />

@@ -79,6 +79,20 @@ Public Class TeacherTests
         Assert.Contains("Update done", teacher.Upload("btnUpdate", "fuImage", "new.jpg", "txtName", "Dunes", "txtDescription", "Sand", "hdnSelectedTags", "History"))
         Assert.NotEqual(picture, Browser.Scalar("SELECT QuizPicture FROM Quizes WHERE QuizId = " & quizId))
         Assert.Equal(1, Browser.Count("SELECT COUNT(*) FROM Quiz_Tags WHERE QuizId = " & quizId))
+
+        ' The description posted back as the page shows it (less the new line that a browser drops) stays as it was.
+        teacher.Open("Teachers/EditQuiz.aspx?QuizId=" & quizId)
+        Dim shown = Text.RegularExpressions.Regex.Match(teacher.Page, "<textarea[^>]*>\r?\n?([^<]*)</textarea>").Groups(1).Value
+        Assert.Contains("Update is done", teacher.Click("btnUpdate", "txtName", "Dunes", "txtDescription", shown, "hdnSelectedTags", "History"))
+        Assert.Equal("Sand", Browser.Scalar("SELECT QuizDescription FROM Quizes WHERE QuizId = " & quizId))
+    End Sub
+
+    <Fact>
+    Public Sub AddQuizLinksTheNameOfAHiddenTagToTheVisibleTag()
+        CreateQuiz("Glaciers", "Ice")
+        Browser.Scalar("UPDATE Tags SET Visible = 0 WHERE TagName = 'Ice'")
+        Dim quizId = CreateQuiz("Icebergs", "Ice")
+        Assert.Equal(1, Browser.Count("SELECT COUNT(*) FROM Quiz_Tags INNER JOIN Tags ON Quiz_Tags.TagId = Tags.TagId WHERE QuizId = " & quizId & " AND TagName = 'Ice' AND Visible = 1"))
     End Sub
 
     <Fact>
