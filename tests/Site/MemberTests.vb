@@ -85,12 +85,15 @@ Public Class MemberTests
     End Sub
 
     <Fact>
-    Public Sub TheWebServiceReturnsTheQuizzesNewestFirst()
+    Public Sub TheWebServiceDescribesItselfAndReturnsTheQuizzesNewestFirst()
         Dim newest = Browser.Count("SELECT MAX(QuizId) FROM Quizes")
-        Dim table = XDocument.Parse(Browser.SignedIn("learner").Open("WebServiceInteractive.asmx/getLatestQuizzes"))
+        Dim learner = Browser.SignedIn("learner")
+        Dim table = XDocument.Parse(learner.Open("WebServiceInteractive.asmx/getLatestQuizzes"))
         Dim ids = table.Descendants("QuizId").Select(Function(id) CLng(id.Value)).ToList()
         Assert.Equal(newest, ids.First())
         Assert.Equal(ids.OrderByDescending(Function(id) id), ids)
         Assert.Equal(Browser.Count("SELECT COUNT(*) FROM Quizes"), ids.Count)
+        ' A client is built from the service's description.
+        Assert.Contains("<wsdl:operation name=""getLatestQuizzes"">", learner.Open("WebServiceInteractive.asmx?wsdl"))
     End Sub
 End Class
