@@ -31,9 +31,7 @@ Public Class DataSetTables
             tables.Tables.Add(New QuizesDataTable)
             Dim schema As New IO.StringWriter
             tables.WriteXmlSchema(schema)
-            If Not xs.Contains(tables.Namespace) Then
-                xs.Add(Xml.Schema.XmlSchema.Read(New IO.StringReader(schema.ToString()), Nothing))
-            End If
+            xs.Add(Xml.Schema.XmlSchema.Read(New IO.StringReader(schema.ToString()), Nothing))
             Dim sequence As New Xml.Schema.XmlSchemaSequence
             sequence.Items.Add(New Xml.Schema.XmlSchemaAny With {.Namespace = "http://www.w3.org/2001/XMLSchema", .MinOccurs = 0, .MaxOccurs = Decimal.MaxValue, .ProcessContents = Xml.Schema.XmlSchemaContentProcessing.Lax})
             sequence.Items.Add(New Xml.Schema.XmlSchemaAny With {.Namespace = "urn:schemas-microsoft-com:xml-diffgram-v1", .ProcessContents = Xml.Schema.XmlSchemaContentProcessing.Lax})
