@@ -4,12 +4,12 @@ Imports System.Data.OleDb
 Namespace Assignment4
 ''' <summary>
 ''' Every method opens the one shared connection. Calling a second method on the same instance while
-''' a returned reader is still open fails, and the failure is swallowed or returns Nothing.
+''' a returned reader is still open fails: a write passes the failure on, and a select returns Nothing.
 ''' </summary>
 Public Class CommentsManagement
     Inherits ConnectionClass
     ''' <summary>
-    ''' Failures are swallowed, so the caller cannot tell whether the row was stored.
+    ''' A failure closes the connection and is passed on to the caller.
     ''' </summary>
     Public Sub InsertComment(ByVal quizId As Integer, ByVal userId As Integer, ByVal CommentContent As String, ByVal CommentDate As DateTime, ByVal CommentVisible As Boolean)
 
@@ -43,7 +43,8 @@ Public Class CommentsManagement
             'Close Connection
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
 
     End Sub
@@ -74,6 +75,7 @@ Public Class CommentsManagement
             myReader = myCommand.ExecuteReader
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
 
@@ -106,6 +108,7 @@ Public Class CommentsManagement
             myReader = myCommand.ExecuteReader
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
 
@@ -146,6 +149,8 @@ Public Class CommentsManagement
 
 
         Catch ex As Exception
+            myConnection.Close()
+            Throw
         End Try
     End Sub
     Public Sub EditCommentByCommentId(ByVal commentID As Integer, ByVal commentContent As String)
@@ -178,6 +183,8 @@ Public Class CommentsManagement
 
 
         Catch ex As Exception
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -210,6 +217,8 @@ Public Class CommentsManagement
 
 
         Catch ex As Exception
+            myConnection.Close()
+            Throw
         End Try
 
     End Sub

@@ -56,13 +56,13 @@ Public Class EmailManagement
             ' emailSet reads Subject, so m_subject must be assigned before this call.
             emailSet()
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
 
     ''' <summary>
-    ''' Any send failure is swallowed, so callers cannot tell whether mail went out.
+    ''' A send failure reaches the caller.
     ''' </summary>
     Public Sub sendMail()
         Try
@@ -72,7 +72,7 @@ Public Class EmailManagement
             client.Send(mailMsg)
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -97,7 +97,7 @@ Public Class EmailManagement
             client.EnableSsl = True
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 

@@ -6,8 +6,8 @@ Public Class PagesNamesManagement
     Inherits ConnectionClass
 
     ''' <summary>
-    ''' The parameter is untyped, so whatever is passed is bound as-is. Failures are swallowed and
-    ''' nothing signals them to the caller.
+    ''' The parameter is untyped, so whatever is passed is bound as-is. A failure closes the
+    ''' connection and is passed on to the caller.
     ''' </summary>
     Public Sub InsertPageName(ByVal pageNameContent)
 
@@ -38,7 +38,8 @@ Public Class PagesNamesManagement
             'Close Connection
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
 
     End Sub
@@ -71,6 +72,7 @@ Public Class PagesNamesManagement
             ' The connection stays open so the reader can be read, and it is not closed here.
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
 

@@ -14,6 +14,7 @@ Public Class ProfilesManagement
             myCommand.Parameters.AddWithValue("@f1", userId)
             Return myCommand.ExecuteReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -26,6 +27,7 @@ Public Class ProfilesManagement
             myCommand.Parameters.AddWithValue("@f1", profileId)
             Return myCommand.ExecuteReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -40,7 +42,8 @@ Public Class ProfilesManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -58,7 +61,8 @@ Public Class ProfilesManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -78,7 +82,8 @@ Public Class ProfilesManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 

@@ -3,8 +3,8 @@ Imports System.Data.OleDb
 
 Namespace Assignment4
 ''' <summary>
-''' Each method opens the shared connection. Any failure is swallowed, and reader methods return
-''' Nothing.
+''' Each method opens the shared connection. A failure closes it: writes pass the failure on, and
+''' reader methods return Nothing.
 ''' </summary>
 Public Class PromotionsRequestManagement
     Inherits ConnectionClass
@@ -37,6 +37,8 @@ Public Class PromotionsRequestManagement
 
 
         Catch ex As Exception
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -73,6 +75,7 @@ Public Class PromotionsRequestManagement
             Return myReader
 
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
 
@@ -107,6 +110,8 @@ Public Class PromotionsRequestManagement
             myConnection.Close()
 
         Catch ex As Exception
+            myConnection.Close()
+            Throw
         End Try
 
     End Sub

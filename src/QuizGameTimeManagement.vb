@@ -21,7 +21,8 @@ Public Class QuizGameTimeManagement
             cmd.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
     Public Function SelectAverageTimeTakenByUser(ByVal userId As Integer) As OleDbDataReader
@@ -41,6 +42,7 @@ Public Class QuizGameTimeManagement
             Return reader
         Catch ex As Exception
             ' Any failure returns Nothing.
+            myConnection.Close()
             Return Nothing
         End Try
 

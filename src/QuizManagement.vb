@@ -2,8 +2,8 @@ Imports Microsoft.VisualBasic
 Imports System.Data.OleDb
 Namespace Assignment4
 ''' <summary>
-''' Data access for the Quizes table. Writes return nothing, and every failure is swallowed by its
-''' Catch. Selects return an open reader, or Nothing on any failure.
+''' Data access for the Quizes table. Writes return nothing, and pass any failure on to the caller.
+''' Selects return an open reader, or Nothing on any failure.
 ''' </summary>
 Public Class QuizManagement
     Inherits ConnectionClass
@@ -13,8 +13,8 @@ Public Class QuizManagement
     '****************************************************************
     'Insert to DB
     Public Sub InsertQuiz(ByVal userID As Integer, ByVal quizName As String, ByVal QuizDescription As String, ByVal QuizDate As Date, ByVal QuizPicture As String)
-        ' Any error, including a failed Open or a constraint violation, is dropped silently, and
-        ' the caller cannot tell that no row was written.
+        ' Any error, including a failed Open or a constraint violation, closes the connection and
+        ' reaches the caller.
         Try
             myConnection.Open()
             Dim myCommand As OleDbCommand
@@ -30,7 +30,8 @@ Public Class QuizManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -50,6 +51,7 @@ Public Class QuizManagement
             myConnection.Close()
             Return CInt(quizId)
         Catch ex As Exception
+            myConnection.Close()
             Return 0
         End Try
     End Function
@@ -70,6 +72,7 @@ Public Class QuizManagement
             ' that method then returns Nothing.
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -86,6 +89,7 @@ Public Class QuizManagement
             myReader = myCommand.ExecuteReader
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -105,6 +109,7 @@ Public Class QuizManagement
             myReader = myCommand.ExecuteReader
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -122,6 +127,7 @@ Public Class QuizManagement
             myReader = myCommand.ExecuteReader
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -140,6 +146,7 @@ Public Class QuizManagement
             myReader = myCommand.ExecuteReader
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -157,6 +164,7 @@ Public Class QuizManagement
             myReader = myCommand.ExecuteReader
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -177,7 +185,8 @@ Public Class QuizManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
     Public Sub UpdateQuizByQuizIDWithoutPicture(ByVal quizID As Integer, ByVal QuizName As String, ByVal QuizDescription As String, ByVal QuizDate As Date)
@@ -198,7 +207,8 @@ Public Class QuizManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -216,6 +226,7 @@ Public Class QuizManagement
             myReader = myCommand.ExecuteReader
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -235,6 +246,7 @@ Public Class QuizManagement
             myReader = myCommand.ExecuteReader
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -255,8 +267,10 @@ Public Class QuizManagement
             ' connection is gone. Columns are matched to the table by name, not by position in the
             ' SELECT.
             myAdapter.Fill(myTable)
+            myConnection.Close()
             Return myTable
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function

@@ -13,7 +13,7 @@ Public Class QuizScoreManagement
     'Insert to DB
     Public Sub InsertQuizScore(ByVal quizId As Integer, ByVal userId As Integer, ByVal quizScoreScore As Integer)
         ' Every call adds a new row, and nothing checks for an earlier score by the same user.
-        ' Each attempt therefore counts in the averages below. Failures are swallowed.
+        ' Each attempt therefore counts in the averages below. Failures reach the caller.
         Try
             myConnection.Open()
             Dim myCommand As OleDbCommand
@@ -27,7 +27,8 @@ Public Class QuizScoreManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -45,6 +46,7 @@ Public Class QuizScoreManagement
             ' reader.
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -62,6 +64,7 @@ Public Class QuizScoreManagement
             myReader = myCommand.ExecuteReader
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -80,6 +83,7 @@ Public Class QuizScoreManagement
             myReader = myCommand.ExecuteReader
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -96,6 +100,7 @@ Public Class QuizScoreManagement
             myReader = myCommand.ExecuteReader
             Return myReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function

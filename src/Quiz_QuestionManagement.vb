@@ -24,7 +24,8 @@ Public Class Quiz_QuestionManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -42,6 +43,7 @@ Public Class Quiz_QuestionManagement
             myConnection.Close()
             Return CInt(count)
         Catch ex As Exception
+            myConnection.Close()
             Return 0
         End Try
     End Function
@@ -54,6 +56,7 @@ Public Class Quiz_QuestionManagement
             myCommand.Parameters.AddWithValue("@f1", quizQuestionId)
             Return myCommand.ExecuteReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -76,7 +79,8 @@ Public Class Quiz_QuestionManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -100,7 +104,8 @@ Public Class Quiz_QuestionManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 

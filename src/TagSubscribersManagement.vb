@@ -17,7 +17,8 @@ Public Class TagSubscribersManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -36,6 +37,7 @@ Public Class TagSubscribersManagement
             myConnection.Close()
             Return CInt(count)
         Catch ex As Exception
+            myConnection.Close()
             Return 0
         End Try
     End Function

@@ -1,7 +1,7 @@
 Imports System.Data.OleDb
 Namespace Assignment4
 ''' <summary>
-''' Data access for the Tags and Quiz_Tags tables. Writes swallow their failures, and selects return
+''' Data access for the Tags and Quiz_Tags tables. Writes pass their failures on, and selects return
 ''' an open reader, or Nothing on any failure.
 ''' </summary>
 Public Class TagsManagement
@@ -18,7 +18,8 @@ Public Class TagsManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -32,7 +33,8 @@ Public Class TagsManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -45,7 +47,8 @@ Public Class TagsManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -60,7 +63,8 @@ Public Class TagsManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -71,6 +75,7 @@ Public Class TagsManagement
             myCommand.CommandType = CommandType.Text
             Return myCommand.ExecuteReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -83,6 +88,7 @@ Public Class TagsManagement
             myCommand.Parameters.AddWithValue("@f1", quizId)
             Return myCommand.ExecuteReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -95,6 +101,7 @@ Public Class TagsManagement
             myCommand.Parameters.AddWithValue("@f1", tagId)
             Return myCommand.ExecuteReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -113,6 +120,7 @@ Public Class TagsManagement
             myConnection.Close()
             Return CInt(tagId)
         Catch ex As Exception
+            myConnection.Close()
             Return 0
         End Try
     End Function
@@ -132,6 +140,7 @@ Public Class TagsManagement
             myConnection.Close()
             Return CInt(count)
         Catch ex As Exception
+            myConnection.Close()
             Return 0
         End Try
     End Function

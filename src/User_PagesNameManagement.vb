@@ -23,7 +23,8 @@ Public Class User_PagesNameManagement
             myConnection.Close()
         Catch ex As Exception
             'error
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -48,6 +49,7 @@ Public Class User_PagesNameManagement
 
         Catch ex As Exception
             ' Callers must check for Nothing, which stands for any failure.
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -76,6 +78,7 @@ Public Class User_PagesNameManagement
 
 
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -103,6 +106,7 @@ Public Class User_PagesNameManagement
 
 
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -131,6 +135,7 @@ Public Class User_PagesNameManagement
 
 
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function

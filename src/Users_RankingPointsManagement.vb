@@ -16,7 +16,8 @@ Public Class Users_RankingPointsManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 
@@ -35,6 +36,7 @@ Public Class Users_RankingPointsManagement
             myConnection.Close()
             Return CInt(points)
         Catch ex As Exception
+            myConnection.Close()
             Return 0
         End Try
     End Function
@@ -47,6 +49,7 @@ Public Class Users_RankingPointsManagement
             myCommand.Parameters.AddWithValue("@f1", rankingPointId)
             Return myCommand.ExecuteReader
         Catch ex As Exception
+            myConnection.Close()
             Return Nothing
         End Try
     End Function
@@ -61,7 +64,8 @@ Public Class Users_RankingPointsManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 

@@ -21,6 +21,7 @@ Public Class aspNet_UsersInRolesManagement
             myConnection.Close()
             Return CInt(count)
         Catch ex As Exception
+            myConnection.Close()
             Return 0
         End Try
     End Function
@@ -35,7 +36,8 @@ Public Class aspNet_UsersInRolesManagement
             myCommand.ExecuteNonQuery()
             myConnection.Close()
         Catch ex As Exception
-
+            myConnection.Close()
+            Throw
         End Try
     End Sub
 

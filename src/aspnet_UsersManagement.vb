@@ -32,6 +32,7 @@ Public Class aspnet_UsersManagement
 
 
         Catch ex As Exception
+            myConnection.Close()
             Return 0
         End Try
 
@@ -67,6 +68,7 @@ Public Class aspnet_UsersManagement
 
 
         Catch ex As Exception
+            myConnection.Close()
             Return 0
         End Try
 

@@ -86,7 +86,9 @@ Public Class DataTests
         Call New TagsManagement().InsertQuizTag(second, 2)
         Assert.Equal({"Second", "First"}, Rows(New QuizManagement().SelectQuizzesLatestByTag(2), "QuizName"))
         Assert.Equal({"Second", "First"}, Rows(New QuizManagement().SelectQuizzesLatest(), "QuizName"))
-        Assert.Equal(New Object() {"Second", "First"}, New QuizManagement().SelectLatestQuizesForWebService().Rows.Cast(Of System.Data.DataRow)().Select(Function(row) row("QuizName")).ToArray())
+        Dim service As New QuizManagement
+        service.SelectLatestQuizesForWebService()
+        Assert.Equal(New Object() {"Second", "First"}, service.SelectLatestQuizesForWebService().Rows.Cast(Of System.Data.DataRow)().Select(Function(row) row("QuizName")).ToArray())
     End Sub
 
     <Fact>
@@ -116,6 +118,37 @@ Public Class DataTests
         Assert.Equal(3, New aspnet_UsersManagement().SelectTopASPNETUser())
         Database.Scalar(file, "INSERT INTO aspnet_Users VALUES (7, 'newcomer')")
         Assert.Equal(7, New aspnet_UsersManagement().SelectTopASPNETUser())
-        Assert.Equal(7, New aspnet_UsersManagement().SelectUserIDByUsername("newcomer"))
+        Dim users As New aspnet_UsersManagement
+        Assert.Equal(0, users.SelectUserIDByUsername("nobody"))
+        Assert.Equal(7, users.SelectUserIDByUsername("newcomer"))
+    End Sub
+
+    ''' <summary>Points the data object at the same database through a connection that can only read it.</summary>
+    Private Function WithReadOnlyConnection(Of T As ConnectionClass)(ByVal data As T) As T
+        data.myConnection = Activator.CreateInstance(data.myConnection.GetType(), "Data Source=" & file & ";Read Only=True")
+        Return data
+    End Function
+
+    <Fact>
+    Public Sub AFailedWriteReachesTheCallerAndLeavesTheConnectionClosed()
+        Dim quizId = AddQuiz(2, "Lakes", "water", #1/1/2026#)
+        Dim quizzes = WithReadOnlyConnection(New QuizManagement)
+        Assert.ThrowsAny(Of Exception)(Sub() quizzes.InsertQuiz(2, "Ponds", "still", #1/2/2026#, "Pictures/Quiz/p.png"))
+        Assert.ThrowsAny(Of Exception)(Sub() quizzes.UpdateQuizByQuizIDWithPicture(quizId, "Seas", "salt", #1/2/2026#, "Pictures/Quiz/s.png"))
+        Assert.ThrowsAny(Of Exception)(Sub() quizzes.UpdateQuizByQuizIDWithoutPicture(quizId, "Seas", "salt", #1/2/2026#))
+        Assert.Equal(quizId, quizzes.SelectTopQuizID())
+        Dim pages = WithReadOnlyConnection(New PagesNamesManagement)
+        Assert.ThrowsAny(Of Exception)(Sub() pages.InsertPageName("QuizOverview.aspx?quizId=" & quizId))
+        Assert.False(pages.SelectPagesNamesByPageNameContent("QuizOverview.aspx?quizId=" & quizId).HasRows)
+        Dim requests = WithReadOnlyConnection(New PromotionsRequestManagement)
+        Assert.ThrowsAny(Of Exception)(Sub() requests.InsertRequest(3, 1))
+        Assert.False(requests.SelectPromotionByPromotionId(1).HasRows)
+    End Sub
+
+    <Fact>
+    Public Sub AMailThatCannotBeSentIsReported()
+        Dim mail As New EmailManagement("teacher@localhost", "A new comment", "New Comment has been added")
+        mail.Port = 1
+        Assert.ThrowsAny(Of Exception)(Sub() mail.sendMail())
     End Sub
 End Class
