@@ -23,9 +23,10 @@ Public Class AddQuiz
                 End While
             End If
             hdnDBTags.Value = dbTags
+            tm.myConnection.Close()
 
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 
@@ -41,8 +42,8 @@ Public Class AddQuiz
                 If (fileUploadPicture.HasFile) Then
 
                     Dim name As String = Server.HtmlEncode(fileUploadPicture.FileName)
-                    Dim fileExtension As String = System.IO.Path.GetExtension(name)
-                    If fileExtension = ".jpg" Then
+                    Dim fileExtension As String = System.IO.Path.GetExtension(name).ToLowerInvariant()
+                    If fileExtension = ".jpg" Or fileExtension = ".jpeg" Then
                         ' The saved file takes a new GUID as its name, so uploads never collide
                         ' and the uploaded file name is never used on disk.
                         fileName = Id.ToString + ".jpg"
@@ -65,6 +66,7 @@ Public Class AddQuiz
                                 End If
                             End While
                         End If
+                        tm.myConnection.Close()
                         Dim userID As Integer = New aspnet_UsersManagement().SelectUserIDByUsername(User.Identity.Name)
                         For i As Integer = 0 To lstTagNames.Count - 1
                             ' ArrayList.Contains matches with Equals, so only an exact,
@@ -129,8 +131,8 @@ Public Class AddQuiz
             Else
                 lblMessage.Text = "One or more tags are required to create a Quiz"
             End If
-        Catch ex As Exception
-
+        Catch ex As Exception When Not TypeOf ex Is Threading.ThreadAbortException
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 End Class

@@ -74,10 +74,10 @@ Public Class AddQuizQuestions
                 fileName = Server.HtmlEncode(fuPictureUrl.FileName)
                 Dim extension As String = System.IO.Path.GetExtension(fileName).ToLowerInvariant()
 
-                ' Only ".jpg" and ".png" are accepted, compared in lower case. The stored name is
-                ' a new GUID plus that extension, so uploads with the same client name never
+                ' Only ".jpg" (or ".jpeg") and ".png" are accepted, compared in lower case. The stored
+                ' name is a new GUID plus ".jpg" or ".png", so uploads with the same client name never
                 ' overwrite each other.
-                If extension = ".jpg" Then
+                If extension = ".jpg" Or extension = ".jpeg" Then
                     pictureFileName = unique_identifier.ToString + ".jpg"
                     fileOK = True
                 ElseIf extension = ".png" Then
@@ -124,7 +124,7 @@ Public Class AddQuizQuestions
             End If
 
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
 
     End Sub

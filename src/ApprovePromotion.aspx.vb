@@ -32,6 +32,7 @@ Public Class ApprovePromotion
                         promotionTypeId = CType(reader("PromotionTypeId"), Integer)
                     End If
                 End If
+                promotionsRequestObject.myConnection.Close()
 
                 If promotionTypeId = 1 Then
                     roleId = 1
@@ -58,7 +59,7 @@ Public Class ApprovePromotion
                 lblMessage.Text = "Select Value First"
             End If
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 
@@ -72,7 +73,7 @@ Public Class ApprovePromotion
             End If
             grvPromotions.DataBind()
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 

@@ -34,6 +34,7 @@ Public Class BlockUser
                 End If
 
             End If
+            profileObject.myConnection.Close()
 
             If Not isBlocked Then
                 btnBlock.Visible = True
@@ -43,7 +44,7 @@ Public Class BlockUser
                 btnUnblock.Visible = True
             End If
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 
@@ -56,7 +57,7 @@ Public Class BlockUser
             btnBlock.Visible = False
             btnUnblock.Visible = True
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 
@@ -69,7 +70,7 @@ Public Class BlockUser
             btnBlock.Visible = True
             btnUnblock.Visible = False
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 

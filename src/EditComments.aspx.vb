@@ -21,6 +21,7 @@ Public Class EditComments
                             txtComment.Text = CType(reader("CommentContent"), String)
                         End If
                     End If
+                    commentObject.myConnection.Close()
 
                 ElseIf Request.QueryString("ApproveCommentId") <> Nothing Then
                     Dim commentObject As New CommentsManagement
@@ -39,6 +40,7 @@ Public Class EditComments
                             quizId = Convert.ToInt32(reader2("QuizId"))
                         End If
                     End If
+                    commentObject2.myConnection.Close()
 
                     Dim quizObject As New QuizManagement
 
@@ -54,6 +56,7 @@ Public Class EditComments
                             emailTeacher = Convert.ToString(reader3("Email"))
                         End If
                     End If
+                    quizObject.myConnection.Close()
 
                     Dim urlLink As String = System.Web.HttpContext.Current.Request.Url.AbsoluteUri
                     urlLink = urlLink.Replace("Admin/EditComments.aspx?ApproveCommentId=" + Request.QueryString("ApproveCommentId"), "QuizOverview.aspx?quizId=" + quizId.ToString())
@@ -81,20 +84,24 @@ Public Class EditComments
             End If
 
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 
     Protected Sub btnUpdate_Click(sender As Object, e As EventArgs) Handles btnUpdate.Click
         Try
-            Dim commentObject As New CommentsManagement
-            commentObject.EditCommentByCommentId(Convert.ToInt32(Request.QueryString("EditCommentId")), txtComment.Text)
-            grvComments.DataBind()
+            If Request.QueryString("EditCommentId") <> Nothing Then
+                Dim commentObject As New CommentsManagement
+                commentObject.EditCommentByCommentId(Convert.ToInt32(Request.QueryString("EditCommentId")), txtComment.Text)
+                grvComments.DataBind()
 
-            lblMessage.Text = "Comment Updated"
+                lblMessage.Text = "Comment Updated"
+            Else
+                lblMessage.Text = "Select value first"
+            End If
 
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 

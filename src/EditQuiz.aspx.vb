@@ -26,6 +26,7 @@ Public Class EditQuiz
                         End If
 
                     End If
+                    GetQuizQuery.myConnection.Close()
                     loadExistingTags()
                 Else
                     pnlFields.Visible = False
@@ -35,7 +36,7 @@ Public Class EditQuiz
 
             End If
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
 
     End Sub
@@ -48,12 +49,13 @@ Public Class EditQuiz
             If TagsResults.HasRows Then
                 While TagsResults.Read
                     If (Not IsDBNull(TagsResults("TagName"))) Then
-                        allTags = allTags & "<li>" & TagsResults("TagName").ToString & "</li>"
+                        allTags = allTags & "<li>" & Server.HtmlEncode(TagsResults("TagName").ToString) & "</li>"
 
                     End If
 
                 End While
             End If
+            GetTagQuery.myConnection.Close()
             ltrTags.Text = allTags
 
             Dim getAllTags As New TagsManagement
@@ -68,9 +70,10 @@ Public Class EditQuiz
 
                 End While
             End If
+            getAllTags.myConnection.Close()
             hdnDBTags.Value = str
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 
@@ -98,8 +101,8 @@ Public Class EditQuiz
             Dim strPicture As String = String.Empty
             If fuImage.HasFile Then
                 Dim filename As String = Server.HtmlEncode(fuImage.FileName)
-                Dim extension As String = System.IO.Path.GetExtension(filename)
-                If (extension = ".jpg") Then
+                Dim extension As String = System.IO.Path.GetExtension(filename).ToLowerInvariant()
+                If (extension = ".jpg" Or extension = ".jpeg") Then
                     strPicture = uniqueID.ToString & ".jpg"
                     boolImage = True
                 ElseIf extension = ".png" Then
@@ -154,6 +157,7 @@ Public Class EditQuiz
 
             End While
         End If
+        getTags.myConnection.Close()
 
         Dim getUserQuery As New aspnet_UsersManagement()
         Dim intUserID As Integer = getUserQuery.SelectUserIDByUsername(User.Identity.Name)

@@ -22,8 +22,8 @@ Public Class EditQuizQuestion
                 If Request.QueryString("QuizQuestionId") <> Nothing Then
                     pnlFields.Visible = True
                     Dim manageQuiz_Question As Quiz_QuestionManagement = New Quiz_QuestionManagement
-                    ' A non-numeric QuizQuestionId throws here, and the empty Catch leaves the
-                    ' form blank.
+                    ' A non-numeric QuizQuestionId throws here, and the Catch shows why the form
+                    ' stays blank.
                     Dim reader As OleDb.OleDbDataReader = manageQuiz_Question.SelectQuiz_QuestionByQuizQuestionId(Convert.ToInt32(Request.QueryString("QuizQuestionId")))
 
                     ' Only the first row is read.
@@ -60,13 +60,14 @@ Public Class EditQuizQuestion
                         End If
 
                     End If
+                    manageQuiz_Question.myConnection.Close()
 
                 Else
                     pnlFields.Visible = False
                 End If
             End If
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
     ''' <summary>
@@ -110,10 +111,10 @@ Public Class EditQuizQuestion
             newFileName = String.Empty
             If (fuPictureUrl.HasFile) Then
                 fileName = Server.HtmlEncode(fuPictureUrl.FileName)
-                extension = System.IO.Path.GetExtension(fileName)
+                extension = System.IO.Path.GetExtension(fileName).ToLowerInvariant()
 
-                ' The match is case-sensitive, so ".JPG" and ".jpeg" are rejected.
-                If (extension = ".jpg") Then
+                ' The match ignores case, and ".jpeg" is saved as ".jpg".
+                If (extension = ".jpg" Or extension = ".jpeg") Then
                     newFileName = fileGUID.ToString & ".jpg"
                     hasFile = True
                 ElseIf (extension = ".png") Then
@@ -141,7 +142,7 @@ Public Class EditQuizQuestion
                 lblMessage.Text = "Update is done"
             End If
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 
@@ -149,18 +150,19 @@ Public Class EditQuizQuestion
         Try
             Dim quiz_questionManagement As Quiz_QuestionManagement = New Quiz_QuestionManagement
             Dim reader As OleDb.OleDbDataReader = quiz_questionManagement.SelectQuiz_QuestionByQuizQuestionId(Convert.ToInt32(Request.QueryString("QuizQuestionId")))
+            quiz_questionManagement.myConnection.Close()
 
             Dim QuizId As Integer = Convert.ToInt32(Request.QueryString("QuizId"))
 
             Dim context As System.Web.HttpContext = System.Web.HttpContext.Current
             context.Items.Add("QuizId", QuizId)
-            ' Transfer ends the request with a ThreadAbortException. The runtime rethrows it after
-            ' the Catch, so nothing after this line runs. Context.Items lives for this request
-            ' only, which the transfer keeps.
+            ' Transfer ends the request with a ThreadAbortException, which the Catch lets pass,
+            ' so nothing after this line runs. Context.Items lives for this request only, which
+            ' the transfer keeps.
             Server.Transfer("AddQuizQuestions.aspx")
 
-        Catch ex As Exception
-
+        Catch ex As Exception When Not TypeOf ex Is Threading.ThreadAbortException
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 

@@ -24,8 +24,9 @@ Public Class EditRankingPoints
                     txtValue.Text = CStr(dtrRankingPoints("RankingPointValue"))
                 End If
             End If
+            objRankingPointManagement.myConnection.Close()
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 
@@ -44,7 +45,7 @@ Public Class EditRankingPoints
             End If
 
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 End Class

@@ -26,8 +26,9 @@ Public Class EditTags
                 End If
 
             End If
+            objTagManagement.myConnection.Close()
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 
@@ -45,6 +46,7 @@ Public Class EditTags
                         strOldValue = dtrTag("TagName").ToString
                     End If
                 End If
+                objTagManagement.myConnection.Close()
 
                 Dim intValue As Integer = 0
                 ' The duplicate count is only requested when the name changed. A visibility-only
@@ -69,7 +71,7 @@ Public Class EditTags
                 lblMessage.Text = "Select value first"
             End If
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 End Class

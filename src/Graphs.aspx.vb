@@ -115,7 +115,8 @@ Public Class Graphs
     End Sub
 
     Protected Sub btnGenerate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGenerate.Click
-
+        ' The visits are read on this object's connection, which is closed however the click ends.
+        Dim visitorsManagement As User_PagesNameManagement = New User_PagesNameManagement()
         Try
             If Not (drpSelectMonth.SelectedValue = -1) And Not (drpSelectPage.SelectedValue = -1) And Not (drpSelectYear.SelectedValue = -1) Then
 
@@ -136,26 +137,22 @@ Public Class Graphs
                 ' combination of the two.
                 If drpSelectYear.SelectedValue = 0 And drpSelectMonth.SelectedValue = 0 Then
 
-                    Dim visitors As User_PagesNameManagement = New User_PagesNameManagement()
-                    reader = visitors.SelectNumberOfVistorsForAllTimeByPageContent(pageName)
+                    reader = visitorsManagement.SelectNumberOfVistorsForAllTimeByPageContent(pageName)
 
                 ElseIf drpSelectYear.SelectedValue <> 0 And drpSelectMonth.SelectedValue <> 0 Then
                     'retrieve by pageName,Year and Month
 
-                    Dim visitors As User_PagesNameManagement = New User_PagesNameManagement()
                     ' The year comes from the item text. The list is bound from plain integers, so
                     ' text and value are the same.
-                    reader = visitors.SelectNumberOfVistorByPageContentByYearMonth(pageName, Convert.ToInt32(drpSelectYear.SelectedItem.ToString()), drpSelectMonth.SelectedValue)
+                    reader = visitorsManagement.SelectNumberOfVistorByPageContentByYearMonth(pageName, Convert.ToInt32(drpSelectYear.SelectedItem.ToString()), drpSelectMonth.SelectedValue)
 
                 ElseIf drpSelectYear.SelectedValue = 0 And drpSelectMonth.SelectedValue <> 0 Then
                     'month for all years
-                    Dim visitors As User_PagesNameManagement = New User_PagesNameManagement()
-                    reader = visitors.SelectNumberOfVistorByPageContentByMonthAllYears(pageName, drpSelectMonth.SelectedValue)
+                    reader = visitorsManagement.SelectNumberOfVistorByPageContentByMonthAllYears(pageName, drpSelectMonth.SelectedValue)
 
                 ElseIf drpSelectYear.SelectedValue <> 0 And drpSelectMonth.SelectedValue = 0 Then
                     ' for each month of the selected year
-                    Dim visitors As User_PagesNameManagement = New User_PagesNameManagement()
-                    reader = visitors.SelectNumberOfVistorsByPageContentByYearMonthAll(pageName, Convert.ToInt32(drpSelectYear.SelectedItem.ToString()))
+                    reader = visitorsManagement.SelectNumberOfVistorsByPageContentByYearMonthAll(pageName, Convert.ToInt32(drpSelectYear.SelectedItem.ToString()))
                 End If
 
                 'display data to screen
@@ -198,6 +195,7 @@ Public Class Graphs
                                     visitors = readerQuiz("QuizName").ToString
                                 End If
                             End If
+                            quizManage.myConnection.Close()
 
                         ElseIf visitorsName.Contains("PlayQuiz") Then
                             visitorsName = visitorsName.Replace("PlayQuiz.aspx?quizId=", "")
@@ -210,6 +208,7 @@ Public Class Graphs
                                     visitors = readerQuiz("QuizName").ToString
                                 End If
                             End If
+                            quizManage.myConnection.Close()
 
                         ElseIf visitorsName.Contains("ProfileViewer") Then
                             visitorsName = visitorsName.Replace("ProfileViewer.aspx?ProfileId=", "")
@@ -222,6 +221,7 @@ Public Class Graphs
                                     visitors = readerProf("ProfileName").ToString
                                 End If
                             End If
+                            profileManage.myConnection.Close()
 
                         End If
 
@@ -258,7 +258,9 @@ Public Class Graphs
 
 
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
+        Finally
+            visitorsManagement.myConnection.Close()
         End Try
     End Sub
 End Class

@@ -73,6 +73,7 @@ Public Class ProfileManager
                 DropDownYear.SelectedValue = CStr(pupDate.Year)
 
             End If
+            objPM.myConnection.Close()
         Catch ex As Exception
 
         End Try
@@ -145,10 +146,10 @@ Public Class ProfileManager
                 Dim fname As String = Server.HtmlEncode(fileUpl.FileName)
 
                 'Getting the extension
-                Dim extension As String = System.IO.Path.GetExtension(fname)
+                Dim extension As String = System.IO.Path.GetExtension(fname).ToLowerInvariant()
 
                 'Checking the extensions if exist
-                If extension = ".jpg" Then
+                If extension = ".jpg" Or extension = ".jpeg" Then
                     strFileName = avatarName.ToString + ".jpg"
                     blOK = True
                 ElseIf extension = ".png" Then

@@ -46,7 +46,7 @@ Public Class RequestPromotion
 
             End If
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
 
     End Sub

@@ -28,7 +28,7 @@ Public Class SubscribeTags
                 lblMessage.Text = "You have already subscribed to this tag"
             End If
         Catch ex As Exception
-
+            lblMessage.Text = ex.Message
         End Try
     End Sub
 End Class

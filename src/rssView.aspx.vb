@@ -20,6 +20,7 @@ Public Class rssView
                         Dim reader As OleDb.OleDbDataReader = mng.SelectQuizzesLatest
                         Me.rptQuizzes.DataSource = reader
                         Me.rptQuizzes.DataBind()
+                        mng.myConnection.Close()
                     ElseIf action = "latestQuizzesTeacher" Then
                         pnlQuiz.Visible = True
                         pnlComments.Visible = False
@@ -29,6 +30,7 @@ Public Class rssView
                         Dim reader As OleDb.OleDbDataReader = mng.SelectQuizzesLatestByTeacherId(Convert.ToInt32(Request.QueryString("teacherId")))
                         Me.rptQuizzes.DataSource = reader
                         Me.rptQuizzes.DataBind()
+                        mng.myConnection.Close()
                     ElseIf action = "latestComments" Then
                         pnlQuiz.Visible = False
                         pnlComments.Visible = True
@@ -36,6 +38,7 @@ Public Class rssView
                         Dim reader As OleDb.OleDbDataReader = mng.SelectCommentVisibleDesc
                         Me.rptComments.DataSource = reader
                         Me.rptComments.DataBind()
+                        mng.myConnection.Close()
                     End If
                 End If
             End If
@@ -128,6 +131,7 @@ Public Class rssView
                     res += reader("ProfileSurname")
                 End If
             End If
+            mng.myConnection.Close()
             Return FormatForXML(res)
         Catch ex As Exception
             Return Nothing

@@ -8,10 +8,13 @@ Imports System.Text.RegularExpressions
 Public Class Browser
     Public Shared ReadOnly Site As String = Environment.GetEnvironmentVariable("SITE_URL")
     Public Shared ReadOnly DatabaseFile As String = Environment.GetEnvironmentVariable("SITE_DB")
+    Public Shared ReadOnly SiteProcess As String = Environment.GetEnvironmentVariable("SITE_PID")
     Private Const Prefix As String = "ctl00$ContentPlaceHolder1$"
     Private ReadOnly client As New HttpClient(New HttpClientHandler With {.CookieContainer = New Net.CookieContainer})
     Public Page As String = ""
     Public Url As Uri
+    ''' <summary>Whether the site held its database open more often after the last page than before it.</summary>
+    Public LeftConnectionsOpen As Boolean
 
     Public Shared Function SignedIn(ByVal user As String) As Browser
         Dim browser As New Browser
@@ -21,17 +24,17 @@ Public Class Browser
     End Function
 
     Public Function Open(ByVal path As String) As String
-        Return Send(client.GetAsync(Site & "/" & path).Result)
+        Return Send(Function() client.GetAsync(Site & "/" & path))
     End Function
 
     ''' <summary>Clicks a button of the page, with pairs of control IDs and values.</summary>
     Public Function Click(ByVal button As String, ParamArray named() As String) As String
-        Return Send(client.PostAsync(Action(), New FormUrlEncodedContent(Fields(named.Concat({button, "x"}).ToArray(), {}))).Result)
+        Return Send(Function() client.PostAsync(Action(), New FormUrlEncodedContent(Fields(named.Concat({button, "x"}).ToArray(), {}))))
     End Function
 
     ''' <summary>Raises a postback event, as a grid's Select link does.</summary>
     Public Function PostBack(ByVal control As String, ByVal argument As String, ParamArray named() As String) As String
-        Return Send(client.PostAsync(Action(), New FormUrlEncodedContent(Fields(named, {"__EVENTTARGET", Prefix & control, "__EVENTARGUMENT", argument}))).Result)
+        Return Send(Function() client.PostAsync(Action(), New FormUrlEncodedContent(Fields(named, {"__EVENTTARGET", Prefix & control, "__EVENTARGUMENT", argument}))))
     End Function
 
     ''' <summary>Clicks a button with a file (a few bytes) in an upload control.</summary>
@@ -41,7 +44,7 @@ Public Class Browser
             form.Add(New StringContent(pair.Value), pair.Key)
         Next
         form.Add(New ByteArrayContent({137, 80, 78, 71}), Prefix & fileControl, fileName)
-        Return Send(client.PostAsync(Action(), form).Result)
+        Return Send(Function() client.PostAsync(Action(), form))
     End Function
 
     ''' <summary>The page's hidden fields, replaced by the given controls' values and the raw fields.</summary>
@@ -65,10 +68,22 @@ Public Class Browser
         Return New Uri(Url, Attribute(Regex.Match(Page, "<form [^>]*>").Value, "action"))
     End Function
 
-    Private Function Send(ByVal response As HttpResponseMessage) As String
+    Private Function Send(ByVal request As Func(Of Threading.Tasks.Task(Of HttpResponseMessage))) As String
+        Dim opened = OpenDatabaseFiles()
+        Dim response = request().Result
         Url = response.RequestMessage.RequestUri
         Page = response.Content.ReadAsStringAsync().Result
+        LeftConnectionsOpen = OpenDatabaseFiles() > opened
         Return Page
+    End Function
+
+    ''' <summary>How many times the site's process holds its database file open.</summary>
+    Private Shared Function OpenDatabaseFiles() As Integer
+        Return IO.Directory.GetFiles("/proc/" & SiteProcess & "/fd").Count(
+            Function(fd)
+                Dim target As New Text.StringBuilder(4096)
+                Return Mono.Unix.Native.Syscall.readlink(fd, target) > 0 AndAlso target.ToString() = DatabaseFile
+            End Function)
     End Function
 
     Public Shared Function Scalar(ByVal sql As String) As Object

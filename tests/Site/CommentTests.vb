@@ -21,6 +21,8 @@ Public Class CommentTests
     <Fact>
     Public Sub EditingACommentStoresItsNewText()
         Dim id = AddComment("Nice one")
+        admin.Open("Admin/EditComments.aspx")
+        Assert.Contains("Select value first", admin.Click("btnUpdate", "txtComment", "Very nice"))
         admin.Open("Admin/EditComments.aspx?EditCommentId=" & id)
         Assert.Contains("Nice one</textarea>", admin.Page)
         Assert.Contains("Comment Updated", admin.Click("btnUpdate", "txtComment", "Very nice"))

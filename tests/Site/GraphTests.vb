@@ -29,6 +29,7 @@ Public Class GraphTests
         Dim page = admin.Click("btnGenerate", "drpSelectPage", "0", "drpSelectYear", "0", "drpSelectMonth", "0")
         Assert.Contains("{'label': 'Saturn','values': [3]}", page)
         Assert.Contains("{'label': 'Jupiter','values': [2]}", page)
+        Assert.False(admin.LeftConnectionsOpen)
         Assert.Contains("getBarGraph();", page)
         Assert.Contains("id=""infovis""", page)
 

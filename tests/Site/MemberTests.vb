@@ -6,6 +6,7 @@ Public Class MemberTests
     Public Sub TheProfileIsSavedWithAndWithoutAvatarAndShownAgain()
         Dim learner = Browser.SignedIn("learner")
         Assert.Contains("value=""Lea""", learner.Open("ProfileManager.aspx"))
+        Assert.False(learner.LeftConnectionsOpen)
         Dim fields = {"txtName", "Leah", "txtSurname", "Lerner", "DropDownDay", "5", "DropDownMonth", "6", "DropDownYear", "1999", "txtHobbies", "Chess"}
         Assert.Contains("Update is done", learner.Click("btnSubmit", fields))
         Assert.Equal("Leah|Lerner|Chess", Browser.Scalar("SELECT ProfileName || '|' || ProfileSurname || '|' || ProfileHobbies FROM Profiles WHERE UserId = 3"))
@@ -13,6 +14,7 @@ Public Class MemberTests
         Assert.Contains("Only jpeg or png files are allowed", learner.Upload("btnSubmit", "fileUpl", "me.txt", fields))
         Assert.True(IsDBNull(Browser.Scalar("SELECT ProfileAvatar FROM Profiles WHERE UserId = 3")))
         Assert.Contains("Update done", learner.Upload("btnSubmit", "fileUpl", "me.png", fields))
+        Assert.Contains("Update done", learner.Upload("btnSubmit", "fileUpl", "Me.JPEG", fields))
         Dim avatar = CStr(Browser.Scalar("SELECT ProfileAvatar FROM Profiles WHERE UserId = 3"))
         Assert.True(IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(Browser.DatabaseFile), "..", avatar)))
 
@@ -70,6 +72,7 @@ Public Class MemberTests
         Assert.Equal(Browser.Site & "/QuizOverview.aspx?quizId=" & newest, items(0).Element("link").Value)
         Assert.Equal(Browser.Site & "/Pictures/Quiz/n.png", items(0).Element("enclosure").Attribute("url").Value)
         Assert.Equal("Tom Teacher", items(0).Element("author").Value)
+        Assert.False(learner.LeftConnectionsOpen)
 
         learner.Open("rssList.aspx")
         learner.Click("btnTeacher", "drpUsers", "2")
@@ -78,10 +81,12 @@ Public Class MemberTests
         Assert.Equal("Newest", items(0).Element("title").Value)
         Assert.Equal(Browser.Count("SELECT COUNT(*) FROM Quizes WHERE UserId = 2"), items.Count)
         Assert.All(items, Sub(item) Assert.Equal("Tom Teacher", item.Element("author").Value))
+        Assert.False(learner.LeftConnectionsOpen)
 
         learner.Open("rssList.aspx")
         learner.Click("btnCommentsAdded")
         Assert.Equal("Latest Approved Comments", XDocument.Parse(learner.Page).Descendants("title").First().Value)
+        Assert.False(learner.LeftConnectionsOpen)
     End Sub
 
     <Fact>
@@ -89,6 +94,7 @@ Public Class MemberTests
         Dim newest = Browser.Count("SELECT MAX(QuizId) FROM Quizes")
         Dim learner = Browser.SignedIn("learner")
         Dim table = XDocument.Parse(learner.Open("WebServiceInteractive.asmx/getLatestQuizzes"))
+        Assert.False(learner.LeftConnectionsOpen)
         Dim ids = table.Descendants("QuizId").Select(Function(id) CLng(id.Value)).ToList()
         Assert.Equal(newest, ids.First())
         Assert.Equal(ids.OrderByDescending(Function(id) id), ids)

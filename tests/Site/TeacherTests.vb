@@ -21,6 +21,7 @@ Public Class TeacherTests
         Dim points = Browser.Count("SELECT COUNT(*) FROM Users_RankingPoints WHERE UserId = 2")
         Dim quizId = CreateQuiz("Volcanoes", "Science,Lava")
         Assert.Contains("Number of Questions Left: 6", teacher.Page)
+        Assert.False(teacher.LeftConnectionsOpen)
         Assert.Equal("Pictures/Quiz/", CStr(Browser.Scalar("SELECT QuizPicture FROM Quizes WHERE QuizId = " & quizId)).Substring(0, 14))
         Assert.Equal(2, Browser.Count("SELECT COUNT(*) FROM Quiz_Tags INNER JOIN Tags ON Quiz_Tags.TagId = Tags.TagId WHERE QuizId = " & quizId & " AND TagName IN ('Science', 'Lava')"))
         Assert.Equal(1, Browser.Count("SELECT COUNT(*) FROM Tags WHERE TagName = 'Lava'"))
@@ -31,12 +32,15 @@ Public Class TeacherTests
     End Sub
 
     <Fact>
-    Public Sub AddQuizRefusesNoTagNoImageAndOtherFileTypes()
+    Public Sub AddQuizNeedsATagAndAJpegOrPngImage()
         teacher.Open("Teachers/AddQuiz.aspx")
         Assert.Contains("One or more tags are required to create a Quiz", teacher.Upload("btnCreate", "fileUploadPicture", "a.png", "txtName", "X", "txtDescription", "Y"))
         Assert.Contains("Image is required to create a Quiz", teacher.Click("btnCreate", "txtName", "X", "txtDescription", "Y", "hdnSelectedTags", "Maths"))
         Assert.Contains("Only jpeg or png files are allowed", teacher.Upload("btnCreate", "fileUploadPicture", "a.gif", "txtName", "X", "txtDescription", "Y", "hdnSelectedTags", "Maths"))
         Assert.Equal(0, Browser.Count("SELECT COUNT(*) FROM Quizes WHERE QuizName = 'X'"))
+        ' A JPEG picture is taken whatever the case of its extension, and as .jpeg too.
+        teacher.Upload("btnCreate", "fileUploadPicture", "A.JPEG", "txtName", "Caps", "txtDescription", "Y", "hdnSelectedTags", "Maths")
+        Assert.EndsWith(".jpg", CStr(Browser.Scalar("SELECT QuizPicture FROM Quizes WHERE QuizName = 'Caps'")))
     End Sub
 
     <Fact>
@@ -85,6 +89,9 @@ Public Class TeacherTests
         Dim shown = Text.RegularExpressions.Regex.Match(teacher.Page, "<textarea[^>]*>\r?\n?([^<]*)</textarea>").Groups(1).Value
         Assert.Contains("Update is done", teacher.Click("btnUpdate", "txtName", "Dunes", "txtDescription", shown, "hdnSelectedTags", "History"))
         Assert.Equal("Sand", Browser.Scalar("SELECT QuizDescription FROM Quizes WHERE QuizId = " & quizId))
+
+        ' A tag's name is shown as text.
+        Assert.Contains("<li>Fish &amp; Chips</li>", teacher.Click("btnUpdate", "txtName", "Dunes", "txtDescription", "Sand", "hdnSelectedTags", "Fish & Chips"))
     End Sub
 
     <Fact>
@@ -116,7 +123,11 @@ Public Class TeacherTests
         Assert.NotEqual(picture, Browser.Scalar("SELECT Quiz_QuestionPictureUrl FROM Quiz_Questions WHERE Quiz_QuestionId = " & secondId))
 
         Assert.Contains("Add Question 3", teacher.Click("btnAddAnotherQuestion"))
+        Assert.False(teacher.LeftConnectionsOpen)
         AddQuestion("Birch?")
         Assert.Equal(3, Browser.Count("SELECT COUNT(*) FROM Quiz_Questions WHERE QuizId = " & quizId))
+
+        ' A question id that is no number is said to be wrong, not shown as an empty form.
+        Assert.Contains("Input string was not in a correct format", teacher.Open("Teachers/EditQuizQuestion.aspx?QuizId=" & quizId & "&QuizQuestionId=first"))
     End Sub
 End Class
