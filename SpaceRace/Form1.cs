@@ -139,16 +139,20 @@ namespace Assignment4
             foreach (Star star in stars)
                 star.Move();
 
-            // The predicate adds a replacement for each star it removes, which keeps the starfield
-            // at STARS_QUANTITY stars.
-            stars.RemoveWhere(StarOutOfBounds);
+            // Each star removed is then replaced, which keeps the starfield at STARS_QUANTITY stars.
+            int starsGone = stars.RemoveWhere(StarOutOfBounds);
+            for (int i = 0; i < starsGone; i++)
+                this.stars.Add(new Star(this.DisplayRectangle, random, false));
 
             foreach (Obstacle obstacle in obstacles)
                 obstacle.Move();
 
             // Outside a level the set is empty, so this does nothing. During a level each obstacle
-            // that leaves is replaced, keeping the count at obstacleQuantity.
-            obstacles.RemoveWhere(ObstacleOutOfBounds);
+            // that leaves is replaced, keeping the count at obstacleQuantity. Replacements use the
+            // current level, so they get that level's speed range.
+            int obstaclesGone = obstacles.RemoveWhere(ObstacleOutOfBounds);
+            for (int i = 0; i < obstaclesGone; i++)
+                this.obstacles.Add(new Obstacle(this.DisplayRectangle, random, level));
 
             Invalidate();
         }
@@ -164,6 +168,9 @@ namespace Assignment4
             switch (e.KeyCode)
             {
                 case Keys.Space:
+                    // A running level goes on: Space starts a level only when none runs.
+                    if (levelRunning)
+                        break;
                     StartLevel();
                     // Overlays are cleared after StartLevel so the next paint shows only the
                     // running level.
@@ -195,29 +202,20 @@ namespace Assignment4
         }
 
         //If star is off the screen return true to the remove for HashSet that moves them all
-        //Additionally add another star to replace the one that went off the screen
+        //The caller then adds another star to replace the one that went off the screen
         private bool StarOutOfBounds(Star star)
         {
             // A star counts as out only once its right edge has passed the left edge, that is,
             // fully off screen.
             bool outofBounds = star.displayArea.Right < this.DisplayRectangle.Left;
-            if (outofBounds)
-            {
-                this.stars.Add(new Star(this.DisplayRectangle, random, false));
-            }
             return outofBounds;
         }
 
         //If obstacle is off the screen return true to the remove for HashSet that moves them all
-        //Additionally add another obstacle to replace the one that went off the screen
+        //The caller then adds another obstacle to replace the one that went off the screen
         private bool ObstacleOutOfBounds(Obstacle obstacle)
         {
             bool outofBounds = obstacle.displayArea.Right < this.DisplayRectangle.Left;
-            if (outofBounds)
-            {
-                // Replacements use the current level, so they get that level's speed range.
-                this.obstacles.Add(new Obstacle(this.DisplayRectangle, random, level));
-            }
             return outofBounds;
         }
 
@@ -249,6 +247,8 @@ namespace Assignment4
             Point upperLeftCorner = new Point(this.DisplayRectangle.Left + 20, this.DisplayRectangle.Top + 20);
 
             graphics.DrawString(string.Format(text, this.secondsRemaining), drawingFont, drawingBrush, upperLeftCorner);
+            drawingFont.Dispose();
+            drawingBrush.Dispose();
 
         }
 
@@ -262,6 +262,8 @@ namespace Assignment4
             Point topRight = new Point(this.DisplayRectangle.Left + 20, this.DisplayRectangle.Bottom - 40);
 
             graphics.DrawString(string.Format(text, livesRemaining), drawingFont, drawingBrush, topRight);
+            drawingFont.Dispose();
+            drawingBrush.Dispose();
 
         }
 
@@ -275,6 +277,8 @@ namespace Assignment4
             Point topRight = new Point(this.DisplayRectangle.Right - 100, this.DisplayRectangle.Top + 20);
 
             graphics.DrawString(string.Format(text, level), drawingFont, drawingBrush, topRight);
+            drawingFont.Dispose();
+            drawingBrush.Dispose();
 
         }
 
@@ -288,6 +292,8 @@ namespace Assignment4
 
             // The text has no placeholder, so Format returns it unchanged and level is ignored.
             graphics.DrawString(string.Format(text, level), drawingFont, drawingBrush, middleTop);
+            drawingFont.Dispose();
+            drawingBrush.Dispose();
 
         }
 
@@ -302,6 +308,8 @@ namespace Assignment4
             Point middleTop = new Point((this.DisplayRectangle.Width / 2) - 250, this.DisplayRectangle.Height / 2);
 
             graphics.DrawString(string.Format(text, level), drawingFont, drawingBrush, middleTop);
+            drawingFont.Dispose();
+            drawingBrush.Dispose();
 
         }
 
@@ -314,6 +322,8 @@ namespace Assignment4
             Point middleTop = new Point((this.DisplayRectangle.Width / 2) - 250, this.DisplayRectangle.Height / 2);
 
             graphics.DrawString(string.Format(text, level), drawingFont, drawingBrush, middleTop);
+            drawingFont.Dispose();
+            drawingBrush.Dispose();
 
         }
 
@@ -326,6 +336,8 @@ namespace Assignment4
             Point middleTop = new Point((this.DisplayRectangle.Width / 2) - 250, this.DisplayRectangle.Height / 2);  
 
             graphics.DrawString(string.Format(text, level), drawingFont, drawingBrush, middleTop);
+            drawingFont.Dispose();
+            drawingBrush.Dispose();
 
         }
 
@@ -339,6 +351,8 @@ namespace Assignment4
             Point middleMiddle = new Point(this.DisplayRectangle.Width / 2, (this.DisplayRectangle.Height / 2) + 100);
 
             graphics.DrawString(string.Format(text, level), drawingFont, drawingBrush, middleMiddle);
+            drawingFont.Dispose();
+            drawingBrush.Dispose();
 
         }
 

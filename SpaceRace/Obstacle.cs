@@ -95,6 +95,7 @@ namespace Assignment4
             {
                 graphics.FillRectangle(drawingBrush, this.obstacleDisplayArea);
             }
+            drawingBrush.Dispose();
         }
 
         /// <summary>

@@ -77,6 +77,7 @@ namespace Assignment4
         {
             SolidBrush drawingBrush = new SolidBrush(this.color);
             graphics.FillEllipse(drawingBrush, this.starDisplayArea);
+            drawingBrush.Dispose();
         }
 
         public Rectangle displayArea

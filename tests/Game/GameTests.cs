@@ -100,6 +100,9 @@ public class GameTests : IDisposable
         Call("countDownTimer_Tick", form, EventArgs.Empty);
         Assert.Equal(29, Field<int>("secondsRemaining"));
         Paint();
+        // Space again while the level runs adds no more obstacles.
+        Press(Keys.Space);
+        Assert.Equal(5, Count("obstacles"));
     }
 
     [Fact]
