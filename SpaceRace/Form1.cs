@@ -259,9 +259,9 @@ namespace Assignment4
             Font drawingFont = new Font("Arial", 16);
             SolidBrush drawingBrush = new SolidBrush(Color.White);
             // This places the text in the lower left corner, 40 px above the bottom.
-            Point topRight = new Point(this.DisplayRectangle.Left + 20, this.DisplayRectangle.Bottom - 40);
+            Point lowerLeftCorner = new Point(this.DisplayRectangle.Left + 20, this.DisplayRectangle.Bottom - 40);
 
-            graphics.DrawString(string.Format(text, livesRemaining), drawingFont, drawingBrush, topRight);
+            graphics.DrawString(string.Format(text, livesRemaining), drawingFont, drawingBrush, lowerLeftCorner);
             drawingFont.Dispose();
             drawingBrush.Dispose();
 
