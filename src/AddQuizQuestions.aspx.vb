@@ -103,12 +103,12 @@ Public Class AddQuizQuestions
                                                                   txtAnswerExplenation.Text)
 
                     Dim users_RankingPointsManagementObj As New Users_RankingPointsManagement
-                    Dim rankingPointstAddQuiz As Integer
+                    Dim rankingPointsAddQuiz As Integer
                     ' Each saved question awards the points stored for the "Add Quiz" ranking
                     ' type.
-                    rankingPointstAddQuiz = users_RankingPointsManagementObj.SelectRankingPointsByType("Add Quiz")
+                    rankingPointsAddQuiz = users_RankingPointsManagementObj.SelectRankingPointsByType("Add Quiz")
                     Dim userId2 = Convert.ToInt32(userId)
-                    users_RankingPointsManagementObj.InsertUsersRankingPoints(userId2, rankingPointstAddQuiz)
+                    users_RankingPointsManagementObj.InsertUsersRankingPoints(userId2, rankingPointsAddQuiz)
 
                     lblMessage.Text = "Question Submitted. Points awarded. Add Next Question."
                     ' This re-reads the question count, so saving the sixth question shows the

@@ -60,18 +60,18 @@ Public Class EditQuiz
 
             Dim getAllTags As New TagsManagement
             Dim allTagsResult As OleDbDataReader = getAllTags.SelectAllTagsVisible()
-            Dim str As String = ""
+            Dim dbTags As String = ""
             If allTagsResult.HasRows Then
                 While allTagsResult.Read
                     If (Not IsDBNull(allTagsResult("TagName"))) Then
-                        str = str & allTagsResult("TagName").ToString & ","
+                        dbTags = dbTags & allTagsResult("TagName").ToString & ","
 
                     End If
 
                 End While
             End If
             getAllTags.myConnection.Close()
-            hdnDBTags.Value = str
+            hdnDBTags.Value = dbTags
         Catch ex As Exception
             lblMessage.Text = ex.Message
         End Try
@@ -166,8 +166,8 @@ Public Class EditQuiz
                 Dim tagquery As New TagsManagement
                 tagquery.InsertTags(intUserID, selectedTagslist(Index))
                 Dim userRankingQuery As New Users_RankingPointsManagement
-                Dim rankId As Integer = userRankingQuery.SelectRankingPointsByType("Add Tag")
-                userRankingQuery.InsertUsersRankingPoints(intUserID, rankId)
+                Dim rankingPoint As Integer = userRankingQuery.SelectRankingPointsByType("Add Tag")
+                userRankingQuery.InsertUsersRankingPoints(intUserID, rankingPoint)
 
             End If
 

@@ -13,7 +13,7 @@ Public Class EditRankingPoints
     ''' Loads the selected row's value into txtValue so the edit starts from the stored number. A
     ''' NULL value leaves the box unchanged.
     ''' </summary>
-    Protected Sub GridView1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles grvRankings.SelectedIndexChanged
+    Protected Sub grvRankings_SelectedIndexChanged(sender As Object, e As EventArgs) Handles grvRankings.SelectedIndexChanged
         Try
 
             Dim objRankingPointManagement As New Users_RankingPointsManagement

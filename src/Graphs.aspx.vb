@@ -170,55 +170,55 @@ Public Class Graphs
 
                     pnlGraph.Visible = True
 
-                    Dim visitors As String
-                    Dim visitorsName As String
+                    Dim visitedName As String
+                    Dim visitedPage As String
 
                     'each page visitors
                     While reader.Read()
 
-                        visitorsName = reader("PageNameContent").ToString()
+                        visitedPage = reader("PageNameContent").ToString()
                         ' This is reset on every row, so a row whose quiz or profile is not found
                         ' gets an empty label instead of the previous row's name.
-                        visitors = ""
+                        visitedName = ""
 
-                        If visitorsName.Contains("QuizOverview") Then
+                        If visitedPage.Contains("QuizOverview") Then
 
                             ' Removing the URL prefix leaves only the numeric id. Convert.ToInt32
                             ' throws if anything else remains.
-                            visitorsName = visitorsName.Replace("QuizOverview.aspx?quizId=", "")
+                            visitedPage = visitedPage.Replace("QuizOverview.aspx?quizId=", "")
                             Dim quizManage As QuizManagement = New QuizManagement()
-                            Dim readerQuiz As OleDbDataReader = quizManage.SelectQuizByQuizId(Convert.ToInt32(visitorsName))
+                            Dim readerQuiz As OleDbDataReader = quizManage.SelectQuizByQuizId(Convert.ToInt32(visitedPage))
 
                             If readerQuiz.HasRows Then
                                 readerQuiz.Read()
                                 If Not IsDBNull(readerQuiz("QuizName")) Then
-                                    visitors = readerQuiz("QuizName").ToString
+                                    visitedName = readerQuiz("QuizName").ToString
                                 End If
                             End If
                             quizManage.myConnection.Close()
 
-                        ElseIf visitorsName.Contains("PlayQuiz") Then
-                            visitorsName = visitorsName.Replace("PlayQuiz.aspx?quizId=", "")
+                        ElseIf visitedPage.Contains("PlayQuiz") Then
+                            visitedPage = visitedPage.Replace("PlayQuiz.aspx?quizId=", "")
                             Dim quizManage As QuizManagement = New QuizManagement()
-                            Dim readerQuiz As OleDbDataReader = quizManage.SelectQuizByQuizId(Convert.ToInt32(visitorsName))
+                            Dim readerQuiz As OleDbDataReader = quizManage.SelectQuizByQuizId(Convert.ToInt32(visitedPage))
 
                             If readerQuiz.HasRows Then
                                 readerQuiz.Read()
                                 If Not IsDBNull(readerQuiz("QuizName")) Then
-                                    visitors = readerQuiz("QuizName").ToString
+                                    visitedName = readerQuiz("QuizName").ToString
                                 End If
                             End If
                             quizManage.myConnection.Close()
 
-                        ElseIf visitorsName.Contains("ProfileViewer") Then
-                            visitorsName = visitorsName.Replace("ProfileViewer.aspx?ProfileId=", "")
+                        ElseIf visitedPage.Contains("ProfileViewer") Then
+                            visitedPage = visitedPage.Replace("ProfileViewer.aspx?ProfileId=", "")
                             Dim profileManage As ProfilesManagement = New ProfilesManagement()
-                            Dim readerProf As OleDbDataReader = profileManage.SelectProfileByProfileID(Convert.ToInt32(visitorsName))
+                            Dim readerProf As OleDbDataReader = profileManage.SelectProfileByProfileID(Convert.ToInt32(visitedPage))
 
                             If readerProf.HasRows Then
                                 readerProf.Read()
                                 If Not IsDBNull(readerProf("ProfileName")) Then
-                                    visitors = readerProf("ProfileName").ToString
+                                    visitedName = readerProf("ProfileName").ToString
                                 End If
                             End If
                             profileManage.myConnection.Close()
@@ -228,7 +228,7 @@ Public Class Graphs
                         json &= "{"
                         ' The name is escaped because it is placed inside a single-quoted
                         ' JavaScript literal.
-                        json &= "'label': '" & System.Web.HttpUtility.JavaScriptStringEncode(visitors) & "',"
+                        json &= "'label': '" & System.Web.HttpUtility.JavaScriptStringEncode(visitedName) & "',"
                         ' The count is written unquoted, so it becomes a JavaScript number.
                         json &= "'values': [" & reader("visitors").ToString & "]"
                         json &= "},"

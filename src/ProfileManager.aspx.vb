@@ -59,18 +59,18 @@ Public Class ProfileManager
                     txtHobbies.Text = CStr(oleRead("ProfileHobbies"))
                 End If
 
-                Dim pupDate As New DateTime
+                Dim dobDate As New DateTime
 
                 If Not IsDBNull(oleRead("ProfileDob")) Then
-                    pupDate = CDate(oleRead("ProfileDob"))
+                    dobDate = CDate(oleRead("ProfileDob"))
                 End If
 
                 ' Each value must already be among the bound items or the assignment throws, so
                 ' the lists are bound before this runs. With a null ProfileDob the date stays
                 ' 1/1/0001, and year 1 is never in the list.
-                DropDownDay.SelectedValue = CStr(pupDate.Day)
-                DropDownMonth.SelectedValue = CStr(pupDate.Month)
-                DropDownYear.SelectedValue = CStr(pupDate.Year)
+                DropDownDay.SelectedValue = CStr(dobDate.Day)
+                DropDownMonth.SelectedValue = CStr(dobDate.Month)
+                DropDownYear.SelectedValue = CStr(dobDate.Year)
 
             End If
             objPM.myConnection.Close()
