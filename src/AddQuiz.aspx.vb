@@ -99,7 +99,7 @@ Public Class AddQuiz
                         Dim quizId As Integer = New QuizManagement().SelectTopQuizID
 
                         For i As Integer = 0 To lstTagNames.Count - 1
-                            Dim tagName As String = lstTagNames.Item(i).ToString
+                            Dim tagName As String = lstTagNames.Item(i)
                             Dim tm1 As New TagsManagement
                             ' Works for new names too, because the loop above inserted them before
                             ' this lookup.

@@ -107,8 +107,7 @@ Public Class AddQuizQuestions
                     ' Each saved question awards the points stored for the "Add Quiz" ranking
                     ' type.
                     rankingPointsAddQuiz = users_RankingPointsManagementObj.SelectRankingPointsByType("Add Quiz")
-                    Dim userId2 = Convert.ToInt32(userId)
-                    users_RankingPointsManagementObj.InsertUsersRankingPoints(userId2, rankingPointsAddQuiz)
+                    users_RankingPointsManagementObj.InsertUsersRankingPoints(userId, rankingPointsAddQuiz)
 
                     lblMessage.Text = "Question Submitted. Points awarded. Add Next Question."
                     ' This re-reads the question count, so saving the sixth question shows the

@@ -177,7 +177,7 @@ Public Class EditQuiz
         deletetags.DeleteQuizTagByQuizId(CInt(Request.QueryString("QuizId")))
 
         For Index = 0 To selectedTagslist.Count - 1
-            Dim strTagName As String = selectedTagslist(Index).ToString
+            Dim strTagName As String = selectedTagslist(Index)
             Dim gettagID As New TagsManagement
             Dim tagid As Integer = gettagID.SelectTagIdByTagName(strTagName)
             gettagID.InsertQuizTag(Convert.ToInt32(Request.QueryString("QuizId")), tagid)

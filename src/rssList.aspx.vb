@@ -12,7 +12,7 @@ Public Class rssList
         Try
             ' -1 marks the placeholder entry; any other value is passed to rssView as teacherId.
             If drpUsers.SelectedValue <> -1 Then
-                Response.Redirect("~/rssView.aspx?type=latestQuizzesTeacher&teacherId=" & drpUsers.SelectedValue.ToString)
+                Response.Redirect("~/rssView.aspx?type=latestQuizzesTeacher&teacherId=" & drpUsers.SelectedValue)
             Else
                 lblMessage.Text = "Select Teacher First"
             End If
