@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>S7, S8, S10 and S11, signed in as the seeded admin.</summary>
+''' <summary>The admins' pages for promotions, blocking, ranking points and tags, signed in as the seeded admin.</summary>
 Public Class AdminTests
     Private ReadOnly admin As Browser = Browser.SignedIn("admin")
 

@@ -1,7 +1,7 @@
 Imports Xunit
 Imports Assignment4
 
-''' <summary>S9, signed in as the seeded admin, on comments inserted with CommentsManagement.InsertComment.</summary>
+''' <summary>EditComments, signed in as the seeded admin, on comments inserted with CommentsManagement.InsertComment.</summary>
 Public Class CommentTests
     Private ReadOnly admin As Browser = Browser.SignedIn("admin")
     Private ReadOnly quizId As Long

@@ -2,7 +2,7 @@ Imports Xunit
 Imports Assignment4
 
 ''' <summary>
-''' The data calls that no page of this commit makes, on a fresh database, through the OLE DB stand-in.
+''' The data calls that no page makes, on a fresh database, through the OLE DB stand-in.
 ''' </summary>
 Public Class DataTests
     Private ReadOnly file As String = Database.Fresh()

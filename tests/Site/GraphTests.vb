@@ -1,7 +1,7 @@
 Imports Xunit
 Imports Assignment4
 
-''' <summary>S12, signed in as the seeded admin, with visits on the page names that AddQuiz registers.</summary>
+''' <summary>Graphs, signed in as the seeded admin, with visits on the page names that AddQuiz registers.</summary>
 Public Class GraphTests
     Private ReadOnly admin As Browser = Browser.SignedIn("admin")
 

@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>S13 to S19: the members' pages, the feeds and the web service.</summary>
+''' <summary>The members' pages, the feeds and the web service.</summary>
 Public Class MemberTests
     <Fact>
     Public Sub TheProfileIsSavedWithAndWithoutAvatarAndShownAgain()

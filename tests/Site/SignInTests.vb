@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>S1 and S2: the menu by role, and signing in and out through the sign-in stand-in.</summary>
+''' <summary>The menu by role, and signing in and out through the sign-in stand-in.</summary>
 Public Class SignInTests
     Private Shared Function Menu(ByVal page As String) As String
         Return Text.RegularExpressions.Regex.Match(page, "<ul id=""menu"">(.*?)</ul>").Groups(1).Value

@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>S3 to S6, signed in as the seeded teacher.</summary>
+''' <summary>The teachers' pages for adding and editing quizzes and their questions, signed in as the seeded teacher.</summary>
 Public Class TeacherTests
     Private ReadOnly teacher As Browser = Browser.SignedIn("teacher")
 
